@@ -26,55 +26,6 @@ Public Class Data
     Private plRequest As Integer
     Private psServerName As String
     Private pDictValues As Scripting.Dictionary
-    Private Declare Function InternetOpen Lib "wininet.dll" _
-          Alias "InternetOpenA" _
-          (ByVal sAgent As String, _
-           ByVal lAccessType As Integer, _
-           ByVal sProxyName As String, _
-           ByVal sProxyBypass As String, _
-           ByVal lFlags As Integer) _
-           As Integer
-    Private Declare Function InternetReadFile Lib "wininet.dll" _
-          (ByVal hFile As Integer, _
-           ByVal sBuffer As String, _
-           ByVal lNumBytesToRead As Integer, _
-           ByRef lNumberOfBytesRead As Integer) _
-           As Short
-
-    Private Declare Function HttpSendRequest Lib "wininet.dll" _
-       Alias "HttpSendRequestA" _
-      (ByVal hHttpRequest As Integer, _
-       ByVal sHeaders As String, _
-       ByVal lHeadersLength As Integer, _
-       ByVal sOptional As String, _
-       ByVal lOptionalLength As Integer) _
-       As Short
-
-    Private Declare Function InternetConnect Lib "wininet.dll" _
-     Alias "InternetConnectA" _
-    (ByVal hInternetSession As Integer, _
-   ByVal sServerName As String, _
-   ByVal nServerPort As Short, _
-   ByVal sUsername As String, _
-   ByVal sPassword As String, _
-   ByVal lService As Integer, _
-   ByVal lFlags As Integer, _
-   ByVal lContext As Integer) _
-   As Integer
-
-    Private Declare Function HttpOpenRequest Lib "wininet.dll" _
-       Alias "HttpOpenRequestA" _
-      (ByVal hHttpSession As Integer, _
-       ByVal sVerb As String, _
-       ByVal sObjectName As String, _
-       ByVal sVersion As String, _
-       ByVal sReferer As String, _
-       ByVal something As Integer, _
-       ByVal lFlags As Integer, _
-       ByVal lContext As Integer) _
-       As Integer
-    Private Declare Function InternetCloseHandle Lib "wininet.dll" _
-    (ByVal hInet As Integer) As Short
     Private FDate, TDate, NSEIndex, TMonth, FYear, FDay, FMonth, TDay, TYear, ReturnVal, SymbolEQ As Object
     Private PostURL As String
     Public WriteOnly Property Path() As Object

@@ -210,6 +210,81 @@ Public Class Meta_Data
     End Sub
 
     ''' <summary>
+    ''' Moves securities to and from the NIFTY folder: one no longer in the downloaded NIFTY list
+    ''' goes back to its A-Z folder, one new to the list comes into NIFTY.
+    ''' </summary>
+    Public Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        TextMain = ""
+        TextSub = ""
+        TextCenter = "Moving Securities To and From NIFTY Folder..."
+        lstNIFTYList.Items.Clear()
+        lstNIFTYFolder.Items.Clear()
+        lstMoveFromNIFTY.Items.Clear()
+        lstMoveToNIFTY.Items.Clear()
+        Dim NiftyFolder As String = MetaDataPath & "\NSE\NIFTY"
+        Dim SecNames As New Dictionary(Of String, String)
+
+        If My.Computer.FileSystem.FileExists(FileNiftyList) Then
+            Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(FileNiftyList)
+                MyReader.TextFieldType = FileIO.FieldType.Delimited
+                MyReader.SetDelimiters(",")
+                Dim currentRow As String()
+                While Not MyReader.EndOfData
+                    Try
+                        currentRow = MyReader.ReadFields()
+                        ' Company Name, Industry, Symbol, Series, ISIN Code; the header row is skipped.
+                        If currentRow.Length >= 3 AndAlso Trim(currentRow(2)).ToUpper <> "SYMBOL" Then
+                            lstNIFTYList.Items.Add(Trim(currentRow(2)).ToUpper)
+                            SecNames(Trim(currentRow(2)).ToUpper) = Trim(currentRow(0))
+                        End If
+                    Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
+                    End Try
+                End While
+            End Using
+        End If
+
+        Dim MLR As New METALIBLib.MLReader
+        MLR.OpenDirectory(NiftyFolder)
+        Do Until MLR.iMaRecordsLeft <= 0
+            MLR.ReadMaster()
+            lstNIFTYFolder.Items.Add(Trim(MLR.sMaSecSymbol).ToUpper)
+            SecNames(Trim(MLR.sMaSecSymbol).ToUpper) = Trim(MLR.sMaSecName)
+        Loop
+        MLR.CloseDirectory()
+
+        ' An empty list means the NIFTY list was not downloaded: nothing is moved.
+        If lstNIFTYList.Items.Count > 0 Then
+            For Each SSymbol As String In lstNIFTYFolder.Items
+                If Not lstNIFTYList.Items.Contains(SSymbol) Then lstMoveFromNIFTY.Items.Add(SSymbol)
+            Next
+            For Each SSymbol As String In lstNIFTYList.Items
+                If Not lstNIFTYFolder.Items.Contains(SSymbol) Then lstMoveToNIFTY.Items.Add(SSymbol)
+            Next
+        End If
+
+        For Each SSymbol As String In lstMoveFromNIFTY.Items
+            TextSub = SecNames(SSymbol)
+            MoveSecurity(SSymbol, SecNames(SSymbol), NiftyFolder, GetToSecurityPath(Mid(SecNames(SSymbol), 1, 1)))
+        Next
+        For Each SSymbol As String In lstMoveToNIFTY.Items
+            Dim FromFolder As String = FindSecuritySymbol(SSymbol)
+            If FromFolder <> "" Then
+                TextSub = SecNames(SSymbol)
+                MoveSecurity(SSymbol, SecNames(SSymbol), FromFolder, NiftyFolder)
+            End If
+        Next
+
+        TextSub = ""
+        TextCenter = "Done..."
+        Sleep(1000)
+        TextCenter = ""
+
+        If CalledFromFrmMain = False Then
+            MsgBox("Done", MsgBoxStyle.OkOnly)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Deletes the four list files. Files that are absent are skipped, so running it twice is
     ''' harmless.
     ''' </summary>

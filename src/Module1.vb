@@ -73,7 +73,6 @@ Partial Module Module1
     Public MetaDataVersion As String = "NSE EOD"
 
 
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
 
     Private Declare Function SetLocaleInfo Lib "kernel32" Alias "SetLocaleInfoA" (ByVal Locale As Long, ByVal LCType As Long, ByVal lpLCData As String) As Boolean
     Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
@@ -82,10 +81,7 @@ Partial Module Module1
     Private Const HWND_BROADCAST As Int64 = &HFFFF
     Private Const LOCALE_SSHORTDATE As Int32 = &H1F
 
-    Private Declare Function GetSystemDirectory Lib "kernel32" Alias "GetSystemDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Long) As Long
 
-    Public Declare Function GetSystemDirectory Lib "KERNEL32.DLL" Alias "GetSystemDirectoryW" _
-    (ByVal Buffer As System.Text.StringBuilder, ByVal Size As Integer) As Long
 
     Public Const MAX_PATH As Integer = 255
 
@@ -1439,6 +1435,18 @@ L1:
                 GetFromSecurityPath = MetaDataPath & "\NSE\A-Z\OTHER"
 
         End Select
+    End Function
+    Public Function FindSecuritySymbol(ByVal SSymbol As String) As String
+        For Each SecPath As String In My.Computer.FileSystem.GetDirectories(MetaDataPath & "\NSE", FileIO.SearchOption.SearchAllSubDirectories)
+            Dim FindReader As New MLReader
+            If FindReader.IsMetastockDirectory(SecPath) = True Then
+                FindReader.OpenDirectory(SecPath)
+                Dim Found As Boolean = FindReader.bSymbolExists(SSymbol) Or FindReader.bSymbolExists(Trim(SSymbol)) Or FindReader.bSymbolExists(SSymbol.ToUpper()) Or FindReader.bSymbolExists(SSymbol.ToUpper().PadRight(14))
+                FindReader.CloseDirectory()
+                If Found = True Then Return SecPath
+            End If
+        Next
+        Return ""
     End Function
     Public Function GetSecName(ByVal SSymbol As String) As String
         Dim NSESecName As String = ""

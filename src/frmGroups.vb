@@ -19,7 +19,7 @@ Public Class frmGroups
 
         On Error Resume Next
 
-        Dim X As New META_DATA.frmConnectingToWebServer
+        Dim X As New frmConnectingToWebServer
         X.lblMsg.Text = "Creating Group(s) in Meta-Chart®" & vbCrLf & vbCrLf & "Please wait..."
         X.Show()
         CalledFromCreateGroup = True

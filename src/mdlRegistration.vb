@@ -6,6 +6,8 @@ Module mdlRegistration
     Public RegistrationDone As Boolean = False
     Public ReRegistrationDone As Boolean = False
     Public CalledFromMainMenu As Boolean = False
+    Public Const DemoNoOfTimes As Integer = 10
+    Public Const VerificationNoOfTimes As Integer = 3
     Public Function GetCNTRFromRegistry() As String
         Dim ProcessDump As String
         ProcessDump = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Resource\Address", "ProcessID", "")
