@@ -53,7 +53,7 @@ Friend Class EMasterFileRecord
 
         issueName = readString(data, _
                                byte_offset + MFD.FILLER10, _
-                               MFD.FILLER10_LEN)
+                               MFD.FILLER10_LEN - 1)
 
         timeFrame = Chr(data(byte_offset + MFD.TIME_FRAME))
         firstDate = readDate(CVStofloat(data, _

@@ -465,10 +465,10 @@ Public Class Metafile
         Dim RawData() As Byte = ReadFile(File)
         ' The first record is a header and the ubound is one less than the count. For example, 280
         ' bytes with RecLen 28 is 10 records, giving ubound 8 and 9 quotes. A file holding a
-        ' single quote gives 0 and is treated as having no quotes, so DataLoaded stays False.
+        ' single quote gives 0, and a file with only its header -1 and no quotes.
         Quotecount = ((RawData.Length / RecLen) - 2) 'having name=nothing for the ubound
 
-        If Quotecount > 0 Then
+        If Quotecount >= 0 Then
             ReDim QuoteData(Quotecount)
             Dim flds(Math.Min(RecCount - 1, 7)) As Single
             ' Starting at RecLen skips the header record. Field cf of a record sits at byte cf *
@@ -1195,6 +1195,10 @@ Public Class Metafile
             ' constructor writes its file-number byte.
             WriteTo(ukn, Path.GetDirectoryName(File), "MASTER", 1, False)
             WriteTo(ukn, Path.GetDirectoryName(File), "EMASTER", 1, False)
+            ' The next free file number of the old header is kept, so no data file is given out twice.
+            ukn(0) = M(mfd.NEXT_FILE_0)
+            WriteTo(ukn, Path.GetDirectoryName(File), "MASTER", mfd.NEXT_FILE_0 + 1, False)
+            WriteTo(ukn, Path.GetDirectoryName(File), "EMASTER", mfd.NEXT_FILE_0 + 1, False)
         End If
     End Sub
 

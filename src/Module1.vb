@@ -288,6 +288,7 @@ L0:
         FirstChar = FirstChar.ToUpper()
 
         TOPATH = GetToSecurityPath(FirstChar)
+        If FROMPATH = TOPATH Then Exit Sub
 
         Call MoveSecurity(SSym, NewNM, FROMPATH, TOPATH)
 
@@ -373,6 +374,7 @@ L0:
             .SeekToBegin()
             .ReadDay()
             FromDate = .iSeDate
+            .SeekToBegin()
             Do While (.iSeRecordsLeft > 0)
                 .ReadDay()
                 WRTNew.AppendDataRec(.iSeDate, 0, .dSeOpen, .dSeHigh, .dSeLow, .dSeClose, .dSeVolume, .dSeOpenInterest)

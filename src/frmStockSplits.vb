@@ -184,6 +184,7 @@ Public Class frmStockSplits
             objReader.ReadDay()
 
             Dim strFirstDate As String = objReader.iSeDate
+            objReader.SeekToBegin()
             Do While objReader.iSeRecordsLeft > 0
                 objReader.ReadDay()
 

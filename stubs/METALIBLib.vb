@@ -218,7 +218,7 @@ Namespace Global.METALIBLib
             MyBase.CloseSecurity()
         End Sub
 
-        ''' <summary>Creates the security (Portfolio.NewSecurity) in the open folder; name goes whole to EMASTER, 16 characters to MASTER.</summary>
+        ''' <summary>Creates the security (Portfolio.NewSecurity) in the open folder; the symbol is stored blank-padded to 14, the name cut to 16 (MASTER).</summary>
         Public Sub AppendSecurity(ByVal symbol As String, ByVal name As String, ByVal period As PERIODICITY)
             Dim m As Metafile = Pf.NewSecurity(Trim(symbol), Left(name, 16), Date.Today)
             PutMasterFields(m, name, symbol)
@@ -295,7 +295,7 @@ Namespace Global.METALIBLib
             Dirty = True
         End Sub
 
-        ''' <summary>Writes name and symbol (Nothing = keep) into the security's MASTER/EMASTER or XMASTER record, blank-padded.</summary>
+        ''' <summary>Writes name and symbol (Nothing = keep) into the security's MASTER/EMASTER or XMASTER (45-character name) record, blank-padded.</summary>
         Private Sub PutMasterFields(ByVal m As Metafile, ByVal name As String, ByVal symbol As String)
             Dim n As Integer = m.RecordNumber()
             If m.FileName.ToUpper().EndsWith(".MWD") Then
@@ -303,14 +303,16 @@ Namespace Global.METALIBLib
                 If name IsNot Nothing Then PutText("XMASTER", x.MASTER_RECORD_LENGTH, n, x.ISSUE_NAME_0, x.ISSUE_NAME_LEN, name)
                 If symbol IsNot Nothing Then PutText("XMASTER", x.MASTER_RECORD_LENGTH, n, x.SYMBOL_0, x.SYMBOL_LEN, symbol)
             Else
+                ' Both files get 16 characters of name and 14 of symbol (MASTER's widths): EMASTER's
+                ' time frame and dates follow its name field closely.
                 Dim md As New MasterFileDescriptor, ed As New EMasterFileDescriptor
                 If name IsNot Nothing Then
                     PutText("MASTER", md.MASTER_RECORD_LENGTH, n, md.ISSUE_NAME_0, md.ISSUE_NAME_LEN, name)
-                    PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.ISSUE_NAME_0, ed.ISSUE_NAME_LEN, name)
+                    PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.ISSUE_NAME_0, md.ISSUE_NAME_LEN, name)
                 End If
                 If symbol IsNot Nothing Then
                     PutText("MASTER", md.MASTER_RECORD_LENGTH, n, md.SYMBOL_0, md.SYMBOL_LEN, symbol)
-                    PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.SYMBOL_0, ed.SYMBOL_LEN, symbol)
+                    PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.SYMBOL_0, md.SYMBOL_LEN, symbol)
                 End If
             End If
         End Sub

@@ -1,0 +1,110 @@
+' Job tests of the MetaStock library (Portfolio, Metafile, Converter, SymbolList), each on a small
+' folder that the test makes through the project's own classes.
+Public Class LibraryTests
+
+    Private Shared Function NewFolder() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "mdtest-" & Guid.NewGuid.ToString("N")) & "\"
+        Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
+    Private Shared Function MakeSecurity(ByVal Folder As String, ByVal Symbol As String, ByVal Name As String, ByVal Days As Integer) As Portfolio
+        Dim P As New Portfolio(Folder, False)
+        Dim M As Metafile = P.NewSecurity(Symbol, Name, #1/1/2026#)
+        M.LoadQuotes()
+        For i As Integer = 0 To Days - 1
+            M.AddQuote(Format(#1/5/2026#.AddDays(i), "dd-MMM-yyyy"), 100 + i, 110 + i, 90 + i, 95 + i, 0, 1000 * (i + 1))
+        Next
+        M.Save()
+        Return New Portfolio(Folder, True)
+    End Function
+
+    <Fact>
+    Public Sub PortfolioCreatesListsFindsDeletesAndSavesElsewhere()
+        Dim Folder As String = NewFolder()
+        Dim P As New Portfolio(Folder, False)
+        P.NewSecurity("ABB", "ABB LTD", #1/1/2026#)
+        P.NewSecurity("TCS", "TATA CONSULTANCY", #1/1/2026#)
+        P.NewSecurity("INFY", "INFOSYS", #1/1/2026#)
+        Dim Reopened As New Portfolio(Folder, True)
+        Assert.Equal(3, Reopened.SecurityCount)
+        Assert.Equal("TATA CONSULTANCY", Reopened.Security(Reopened.FindSecurityBySymbol("TCS")).GetName.Trim())
+        Assert.Equal("INFY", Reopened.Security(Reopened.FindSecurityByName("INFOSYS")).GetSymbol.Trim())
+        Assert.Equal(-1, Reopened.FindSecurityBySymbol("WIPRO"))
+        Reopened.Delete("TCS")
+        Dim Other As String = NewFolder()
+        Reopened.Save(Other, True)
+        Dim Copy As New Portfolio(Other, True)
+        Assert.Equal(2, Copy.SecurityCount)
+        Assert.Equal(-1, Copy.FindSecurityBySymbol("TCS"))
+        Assert.NotEqual(-1, Copy.FindSecurityBySymbol("ABB"))
+    End Sub
+
+    <Fact>
+    Public Sub MetafileSortsWithoutDuplicatesSavesAndFindsByDate()
+        Dim Folder As String = NewFolder()
+        Dim P As New Portfolio(Folder, False)
+        Dim M As Metafile = P.NewSecurity("SBIN", "STATE BANK", #1/1/2026#)
+        M.LoadQuotes()
+        M.AddQuote("07-Jan-2026", 30, 31, 29, 30, 0, 300)
+        M.AddQuote("05-Jan-2026", 10, 11, 9, 10, 0, 100)
+        M.AddQuote("06-Jan-2026", 20, 21, 19, 20, 0, 200)
+        M.AddQuote("06-Jan-2026", 20, 21, 19, 20, 0, 200)
+        M.Sort(True)
+        M.Save()
+        Dim Reloaded As Metafile = New Portfolio(Folder, True).Security("SBIN")
+        Reloaded.LoadQuotes()
+        Assert.Equal(3, CInt(Reloaded.CountQuotes))
+        Assert.Equal(#1/5/2026#, Reloaded.GetQuote(0).QDate)
+        Assert.Equal(#1/7/2026#, Reloaded.GetQuote(2).QDate)
+        Assert.Equal(20.0!, Reloaded.GetQuote(#1/6/2026#).QClose)
+        Assert.Equal(200.0!, Reloaded.GetQuote(#1/6/2026#).QVolume)
+    End Sub
+
+    <Fact>
+    Public Sub ConverterRoundTripsDelimitedAndXml()
+        Dim Source As Portfolio = MakeSecurity(NewFolder(), "ITC", "ITC LTD", 4)
+        Dim Original As Metafile = Source.Security("ITC")
+        Dim C As New Converter
+        Dim Csv As String = NewFolder() & "ITC.csv"
+        Dim Xml As String = NewFolder() & "ITC.xml"
+        C.MetaToDelimited(Original, Csv, ","c)
+        C.MetaToXML(Original, Xml)
+
+        ' The converter adds to a folder that already holds the MetaStock files.
+        Dim FromCsv As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
+        C.DelimitedToMeta("ITC", "ITC LTD", Csv, FromCsv, ","c)
+        Dim FromXml As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
+        C.XMLToMeta(Xml, FromXml)
+
+        Original.LoadQuotes()
+        For Each Converted As Metafile In {New Portfolio(FromCsv.Path, True).Security("ITC"), New Portfolio(FromXml.Path, True).Security("ITC")}
+            Converted.LoadQuotes()
+            Assert.Equal(CInt(Original.CountQuotes), CInt(Converted.CountQuotes))
+            For i As Integer = 0 To CInt(Original.CountQuotes) - 1
+                Assert.Equal(Original.GetQuote(i).QDate, Converted.GetQuote(i).QDate)
+                Assert.Equal(Original.GetQuote(i).QOpen, Converted.GetQuote(i).QOpen)
+                Assert.Equal(Original.GetQuote(i).QClose, Converted.GetQuote(i).QClose)
+                Assert.Equal(Original.GetQuote(i).QVolume, Converted.GetQuote(i).QVolume)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SymbolListReadsTheSymbolDatabase()
+        Dim Folder As String = NewFolder()
+        ' Version 9 layout: 128-byte records, name at 12 (17), symbol at 58 (9), exchange at 73 (7);
+        ' the last record of the file is not read.
+        Dim Data(128 * 3 - 1) As Byte
+        Dim Put As Action(Of Integer, Integer, String) = Sub(Offset, Length, Text) System.Text.Encoding.ASCII.GetBytes(Text.PadRight(Length)).CopyTo(Data, Offset)
+        Put(12, 17, "RELIANCE IND") : Put(58, 9, "RELIANCE") : Put(73, 7, "NSE")
+        Put(128 + 12, 17, "ABB LTD") : Put(128 + 58, 9, "ABB") : Put(128 + 73, 7, "BSE")
+        File.WriteAllBytes(Folder & "SymbolDatabase90.dta", Data)
+        Dim List As New SymbolList(Folder)
+        Assert.Equal(2, List.GetSymbolList.Length)
+        Assert.Equal("RELIANCE", List.GetSymbolList(0).symbol.Trim())
+        Assert.Equal("ABB LTD", List.GetSymbolList(1).issueName.Trim())
+        Assert.Equal({"NSE", "BSE"}, List.SExchangeList.Select(Function(x) x.Trim()).ToArray())
+    End Sub
+
+End Class
