@@ -54,6 +54,33 @@ Public Module TestSupport
         Return DbFile
     End Function
 
+    ' A small Meta-Data folder: NSE\A-Z\0-9..YZ, NSE\NIFTY and NSE\INDICES as empty MetaStock folders and
+    ' the date file holding UpdatedUpto; the program's MetaDataPath and vMDFolderPath point at it.
+    Public Function NewDataTree(ByVal UpdatedUpto As Date) As String
+        Dim Root As String = NewFolder()
+        MetaDataPath = Root
+        vMDFolderPath = Root
+        CalledFromFrmMain = False
+        For Each SubFolder As String In {"A-Z\0-9", "A-Z\ABC", "A-Z\DEF", "A-Z\GHI", "A-Z\JKL", "A-Z\MNO", "A-Z\PQR", "A-Z\STU", "A-Z\VWX", "A-Z\YZ", "NIFTY", "INDICES"}
+            Dim Writer As New METALIBLib.MLWriter
+            Writer.CreateDirectory(Root & "\NSE\" & SubFolder)
+            Writer.CloseDirectory()
+        Next
+        UpdateLastUpdationDateFile(Format(UpdatedUpto, "dd-MMM-yyyy"))
+        Return Root
+    End Function
+
+    ' Adds a security with one quote a day from FirstDay (close 100, 101, ...; volume 1000, 2000, ...).
+    Public Function AddSecurity(ByVal Folder As String, ByVal Symbol As String, ByVal Name As String, ByVal FirstDay As Date, ByVal Days As Integer) As Metafile
+        Dim M As Metafile = New Portfolio(Folder, True).NewSecurity(Symbol, Name, FirstDay)
+        M.LoadQuotes()
+        For i As Integer = 0 To Days - 1
+            M.AddQuote(Format(FirstDay.AddDays(i), "dd-MMM-yyyy"), 100 + i, 110 + i, 90 + i, 100 + i, 0, 1000 * (i + 1))
+        Next
+        M.Save()
+        Return M
+    End Function
+
     ' Runs Action; every message box it shows is recorded and answered with Answer instead of blocking.
     Public Function AnswerMessageBoxes(ByVal Action As Action, Optional ByVal Answer As DialogResult = DialogResult.OK) As List(Of String)
         Dim Shown As New List(Of String)

@@ -8,6 +8,8 @@ export STUB_DATA="${STUB_DATA:-/tmp/metadata-stubdata}"
 bash ../stubs/setup.sh "$STUB_DATA"
 dotnet build -nologo -v q METADATA.Tests.vbproj
 export MONO_IOMAP=all LANG=en_GB.UTF-8
+# The tests' registry (Mono keeps HKEY_LOCAL_MACHINE under this folder), fresh for each run.
+export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$(mktemp -d)}"
 RUNNER="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 set +e
 xvfb-run -a mono "$RUNNER" bin/Debug/net48/METADATA.Tests.dll -parallel none | tee /tmp/metadata-tests.log
