@@ -754,8 +754,11 @@ Public Class Metafile
             Dim wasDataLoaded = DataLoaded
             Select Case Service
                 Case DataProviders.Service.YahooEOD
+                    qdata = New YahooEODQuote().GetQuoteRange(Symbol, lastqd, Now.Date, AdjustSplits)
                 Case DataProviders.Service.GoogleEOD
+                    qdata = New GoogleEODQuote().GetQuoteRange(Symbol, lastqd, Now.Date, AdjustSplits)
                 Case DataProviders.Service.BSEEOD
+                    qdata = New BSEEODQuote().GetQuoteRange(Symbol, lastqd, Now.Date, AdjustSplits)
                 Case Else
                     Throw New Exception("Service " & Service & " is not a valid service identifier")
             End Select
@@ -806,6 +809,7 @@ Public Class Metafile
                 Dim idx As Integer
                 Select Case Service
                     Case DataProviders.Service.YahooIntraday
+                        qdata = New YahooIntradayQuote().GetQuoteRange(Symbol)
                     Case Else
                         Throw New Exception("Service " & Service & " is not a valid service identifier")
                 End Select
@@ -821,6 +825,7 @@ Public Class Metafile
                 Else
                     If Not qdata Is Nothing AndAlso qdata.Length > 0 Then
                         If QuoteData Is Nothing Then
+                            LastUpdQuoteCount = qdata.Length
                             ReDim Preserve QuoteData(qdata.Length - 1)
                             For idx = (qdata.Length - 1) To 0 Step -1
                                 Dim IQuote As New Quote(qdata(idx).QDate, qdata(idx).QTime, qdata(idx).QOpen, qdata(idx).QHigh, qdata(idx).QLow, qdata(idx).QClose, qdata(idx).QInterest, qdata(idx).QVolume)
@@ -832,7 +837,6 @@ Public Class Metafile
                             Return qdata.Length
                         Else
                             Dim Fixdel As Integer = 0
-                            LastUpdQuoteCount = qdata.Length
                             If Not QuoteData.Length = 0 Then
                                 If QuoteData(QuoteData.Length - 1).QDate < qdata(0).QDate Then
                                 Else
@@ -844,6 +848,7 @@ Public Class Metafile
                                     Next
                                 End If
                             End If
+                            LastUpdQuoteCount = qdata.Length - Fixdel
                             ReDim Preserve QuoteData(QuoteData.Length + qdata.Length - 1 - Fixdel + initialUBound)
                             For idx = (qdata.Length - 1 - Fixdel) To 0 Step -1
                                 Dim IQuote As New Quote(qdata(idx).QDate, qdata(idx).QTime, qdata(idx).QOpen, qdata(idx).QHigh, qdata(idx).QLow, qdata(idx).QClose, qdata(idx).QInterest, qdata(idx).QVolume)
@@ -852,7 +857,7 @@ Public Class Metafile
                             Next
                             LDate = QuoteData(QuoteData.Length - 1).QDate
                             DataLoaded = True
-                            Return qdata.Length
+                            Return qdata.Length - Fixdel
                         End If
                     Else
                         Return Nothing

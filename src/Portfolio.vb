@@ -433,6 +433,7 @@ Option Compare Text
                             SecUpd(tU) = ""
                             Threading.Interlocked.Increment(UDone)
                             Threading.Interlocked.Exchange(UCount, UCount + UThreads(tU).UpdateCount)
+                            UThreads(tU).UpdateCount = 0 ' counted: the drain below must not add it again
                         End If
                     Next
                 Loop

@@ -1,0 +1,174 @@
+Imports System.Threading
+
+' Job tests of the library's online update (Metafile.Update, Portfolio.Update through SUTC) against
+' the quote stand-in, and of Data and cDownload as callers use them.
+Public Class OnlineUpdateTests
+
+    Private Shared Function NewSymbol() As String
+        Return "Q" & Guid.NewGuid.ToString("N").Substring(0, 8).ToUpper
+    End Function
+
+    ' A MetaStock folder with a security per symbol, quoted 5-7 Jan 2026; the quote stand-in holds
+    ' each symbol's days 5-12 Jan 2026 (open 200 + day index, close 205).
+    Private Shared Function NewPortfolio(ByVal ParamArray Symbols As String()) As Portfolio
+        Dim Folder As String = NewFolder()
+        Dim Writer As New METALIBLib.MLWriter
+        Writer.CreateDirectory(Folder)
+        Writer.CloseDirectory()
+        For Each Sym As String In Symbols
+            AddSecurity(Folder, Sym, Sym & " LTD", #1/5/2026#, 3)
+            Serve("quotes", Sym & ".csv", String.Join(vbLf, Enumerable.Range(0, 8).Select(Function(i) Format(#1/5/2026#.AddDays(i), "yyyy-MM-dd") & "," & (200 + i) & ",210,190,205,5000")))
+        Next
+        Return New Portfolio(Folder, True)
+    End Function
+
+    Private Shared Function StoredQuotes(ByVal P As Portfolio, ByVal Sym As String) As Metafile
+        Dim M As Metafile = New Portfolio(P.Path, True).Security(Sym)
+        M.LoadQuotes()
+        Return M
+    End Function
+
+    Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
+        Dim Until As Date = Now.AddSeconds(30)
+        Do Until Condition() OrElse Now > Until
+            Thread.Sleep(10)
+        Loop
+        Assert.True(Condition())
+    End Sub
+
+    <Theory>
+    <InlineData(DataProviders.Service.YahooEOD, False, 5)>
+    <InlineData(DataProviders.Service.GoogleEOD, False, 5)>
+    <InlineData(DataProviders.Service.BSEEOD, False, 5)>
+    <InlineData(DataProviders.Service.YahooEOD, True, 7)>
+    Public Sub MetafileUpdateAddsTheMissingDaysFromEachEodService(ByVal Service As DataProviders.Service, ByVal Delayed20min As Boolean, ByVal Count As Integer)
+        Dim Sym As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio(Sym)
+        Dim M As Metafile = P.Security(Sym)
+        Assert.Equal(CLng(Count), M.Update(Service, False, Delayed20min))
+        Assert.Equal(CLng(Count), M.LastUpdateQuoteCount)
+        M.Save()
+        Dim Stored As Metafile = StoredQuotes(P, Sym)
+        Assert.Equal(8, CInt(Stored.CountQuotes))
+        Assert.Equal(#1/12/2026#, Stored.GetQuote(7).QDate)
+        Assert.Equal(207.0!, Stored.GetQuote(7).QOpen)
+        Assert.Equal(#1/7/2026#, Stored.GetQuote(2).QDate)
+    End Sub
+
+    <Fact>
+    Public Sub MetafileUpdateAddsTheNewBarsFromYahooIntraday()
+        Dim Sym As String = NewSymbol()
+        Dim Bars As Func(Of Integer, String) = Function(n) String.Join(vbLf, Enumerable.Range(0, n).Select(Function(i) "2026-01-12 09:" & (15 + i) & "," & (10 + i) & ",12,9,11,100"))
+        Serve("quotes", Sym & ".intraday.csv", Bars(3))
+        Dim M As Metafile = New Portfolio(NewFolder(), False).NewSecurity(Sym, "INTRADAY", #1/12/2026#)
+        ' An intraday security: time, open, high and low stored (7 fields of 4 bytes).
+        M.TimeFrame = "I"
+        M.IDATime = 1
+        M.StoredFields = New Fields(&HB8)
+        Assert.Equal(3L, M.Update(DataProviders.Service.YahooIntraday, False, False))
+        Assert.Equal(3L, M.LastUpdateQuoteCount)
+        M.Save()
+        Serve("quotes", Sym & ".intraday.csv", Bars(5))
+        Assert.Equal(2L, M.Update(DataProviders.Service.YahooIntraday, False, False))
+        Assert.Equal(2L, M.LastUpdateQuoteCount)
+        M.Save()
+        M.UnloadQuotes()
+        M.LoadQuotes()
+        Assert.Equal(5, CInt(M.CountQuotes))
+        Assert.Equal(#1/12/2026#, M.GetQuote(4).QDate)
+        Assert.Equal(91900.0!, M.GetQuote(4).QTime)
+        Assert.Equal(14.0!, M.GetQuote(4).QOpen)
+    End Sub
+
+    <Fact>
+    Public Sub PortfolioUpdateWithoutThreadingUpdatesAndSavesEverySecurity()
+        Dim A As String = NewSymbol(), B As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio(A, B)
+        P.DataProvider(Nothing) = DataProviders.Service.GoogleEOD
+        Assert.Equal(10L, P.Update(False))
+        Assert.Equal(8, CInt(StoredQuotes(P, A).CountQuotes))
+        Assert.Equal(8, CInt(StoredQuotes(P, B).CountQuotes))
+    End Sub
+
+    ' Holding a security's "Data File" lock keeps its worker in Save, so the progress can be read.
+    <Fact>
+    Public Sub PortfolioUpdateOnThreadsReportsItsProgress()
+        Dim A As String = NewSymbol(), B As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio(A, B)
+        P.ThreadCount = 1
+        Using Hold As New Mutex(False, "Data File " & B)
+            Hold.WaitOne()
+            Assert.Equal(0L, P.Update())
+            WaitFor(Function() P.UpdatingSecurities.Contains(B))
+            Assert.Equal(0.5D, P.UpdatePercentage)
+            Assert.Equal(5L, P.QuotesUpdated)
+            Hold.ReleaseMutex()
+        End Using
+        WaitFor(Function() P.UpdatePercentage = 1)
+        Assert.Equal(10L, P.QuotesUpdated)
+        Assert.Equal({Nothing}, P.UpdatingSecurities)
+        Assert.Equal(8, CInt(StoredQuotes(P, A).CountQuotes))
+        Assert.Equal(8, CInt(StoredQuotes(P, B).CountQuotes))
+    End Sub
+
+    <Fact>
+    Public Sub StopUpdateStopsARunningUpdate()
+        Dim A As String = NewSymbol(), B As String = NewSymbol(), C As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio(A, B, C)
+        P.ThreadCount = 1
+        Using Hold As New Mutex(False, "Data File " & B)
+            Hold.WaitOne()
+            P.Update()
+            WaitFor(Function() P.UpdatingSecurities.Contains(B))
+            Thread.Sleep(300) ' B's worker started (aborted before its start, the update would wait for it forever)
+            P.StopUpdate()
+            Hold.ReleaseMutex()
+        End Using
+        WaitFor(Function() StoredQuotes(P, B).CountQuotes = 8)
+        Assert.Equal(1D, P.UpdatePercentage)
+        Assert.Equal(3, CInt(StoredQuotes(P, C).CountQuotes))
+        Assert.Throws(Of Exception)(Sub() P.StopUpdate())
+    End Sub
+
+    <Fact>
+    Public Sub DataPostsTheIndexFormToNse()
+        Dim Ndx As String = "H6 INDEX " & NewSymbol()
+        Serve("quotes", Ndx & ".csv", "2026-01-05,100,110,90,105,1000" & vbLf & "2026-01-06,101,111,91,106,2000")
+        Dim D As Object = CreateObject("Data_NET.Data")
+        D.Path = "/marketinfo/indices/histdata/historicalindices.jsp"
+        D.Index = Ndx
+        D.FromDate = "01-01-2026"
+        D.ToDate = "31-01-2026"
+        Assert.False(D.Execute("1"))
+        Assert.True(D.Execute("147852"))
+        Assert.Equal("Pass", D.ReturnValue)
+        Dim Made As String = File.ReadAllText(Path.Combine(StubData, "www.nseindia.com", "content", "indices", "histdata", Ndx & "01-01-2026-31-01-2026.csv"))
+        Assert.Contains("06-Jan-2026,101,111,91,106,2000", Made)
+        D.Index = "H6 NO SUCH INDEX"
+        Assert.False(D.Execute("147852"))
+        Assert.Equal("Failed", D.ReturnValue)
+    End Sub
+
+    <Fact>
+    Public Sub CDownloadDownloadsIntoANewFolderWithProgressAndTheServersDate()
+        Dim Name As String = NewSymbol() & ".exe"
+        Serve("www.updates-server.example", "download/" & Name, New Byte(10000) {})
+        Dim Served As Date = File.GetLastWriteTime(Path.Combine(StubData, "www.updates-server.example", "download", Name))
+        Dim Target As String = Path.Combine(NewFolder(), "new", Name)
+        Dim D As New cDownload With {.BufferSize = 4096}
+        Dim Received As New List(Of Long)
+        AddHandler D.DownloadProgress, Sub(Min, Max, Value, Left, Speed, Seconds) Received.Add(Value)
+        Dim ErrNum As Integer
+        Assert.True(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, False, 10000, ErrNum))
+        Assert.True(Received.Count > 1)
+        Assert.Equal(10001L, Received.Last())
+        Assert.Equal(10001L, New FileInfo(Target).Length)
+        Assert.Equal(Served.ToString("s"), File.GetLastWriteTime(Target).ToString("s"))
+        Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, False, 10000, ErrNum))
+        Assert.Equal(58, ErrNum)
+        Assert.True(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, True, 10000, ErrNum))
+        Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/missing-" & Name, True, 10000, ErrNum))
+        Assert.NotEqual(0, ErrNum)
+    End Sub
+
+End Class
