@@ -28,7 +28,7 @@ Public Class frmGroups
 
         For Each itm In CheckedListBox1.CheckedItems
             Dim mitm As String = CStr(itm)
-            mitm = Mid(mitm, 9) & ".csv"
+            mitm = Mid(mitm, 12) & ".csv"
             GetSecSymbol(mitm)
             Application.DoEvents()
         Next
@@ -175,7 +175,6 @@ Public Class frmGroups
 
                         SYMBOLNM = Trim(SYMBOLNM)
 
-                        SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         SYMBOLNM = Trim(SYMBOLNM) & Space(14 - (Len(Trim(SYMBOLNM))))
                         SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         Exportrow = Exportrow + 1
@@ -282,8 +281,8 @@ Err_SearchSymbolInDirectories:
         Application.DoEvents()
 
         Dim SelectedGroup As String = CheckedListBox1.SelectedItem
-        Dim NM As String = "ELDELIN - " & Mid(SelectedGroup, 9)
-        SelectedGroup = Mid(SelectedGroup, 9) & ".csv"
+        Dim NM As String = "ELDELIN - " & Mid(SelectedGroup, 12)
+        SelectedGroup = Mid(SelectedGroup, 12) & ".csv"
 
         GetSecSymbol(SelectedGroup)
 
