@@ -148,14 +148,14 @@ NextFolder:
         ' \NSE\, whose parent folder does not end in INDICES, and when both winmd.dat and the
         ' marker file exist.
         If My.Computer.FileSystem.FileExists(GetSystemDir() & "\winmd.dat") Then
-            If FN.ToUpper.StartsWith(frmMain.txtMDDirPath.Text.ToUpper & "\") Then
+            If FN.Replace("/", "\").ToUpper.StartsWith(frmMain.txtMDDirPath.Text.Replace("/", "\").ToUpper & "\") Then
                 ' Takes the last 7 characters of the parent path, e.g. "D:\Data\NSE\INDICES" gives
                 ' "INDICES".
                 If StrReverse(Mid(StrReverse(My.Computer.FileSystem.GetParentPath(FN)), 1, 7)) = "INDICES" Then
                     'No Action Required
                 Else
-                    If InStr(FN, "\NSE\", CompareMethod.Text) Then
-                        If My.Computer.FileSystem.FileExists(frmMain.txtMDDirPath.Text.ToUpper & "\Meta-Data® - © ELDELIN Solutions Private Limited") Then
+                    If InStr(FN.Replace("/", "\"), "\NSE\", CompareMethod.Text) Then
+                        If My.Computer.FileSystem.FileExists(frmMain.txtMDDirPath.Text & "\Meta-Data® - © ELDELIN Solutions Private Limited") Then
                             META_CON.CursorLocation = CursorLocationEnum.adUseClient
                             META_CON.Open("Driver={Microsoft Access Driver (*.mdb)};PWD=YOUR_DB_PASSWORD;DBQ=" & GetSystemDir() & "\winmd.dat")
                             INDEX_CONNECTION_AVAILABLE = True
