@@ -175,6 +175,7 @@ Public Class frmGroups
 
                         SYMBOLNM = Trim(SYMBOLNM)
 
+                        SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         SYMBOLNM = Trim(SYMBOLNM) & Space(14 - (Len(Trim(SYMBOLNM))))
                         SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         Exportrow = Exportrow + 1

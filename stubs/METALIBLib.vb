@@ -358,7 +358,7 @@ Namespace Global.METALIBLib
                 Do While r.iMaRecordsLeft > 0
                     r.ReadMaster()
                     Dim nm As String = Trim(r.sMaSecName)
-                    If MLReader.Same(r.sMaSecSymbol, text) OrElse MLReader.Same(nm, text) OrElse
+                    If String.Equals(r.sMaSecSymbol, text, StringComparison.OrdinalIgnoreCase) OrElse MLReader.Same(nm, text) OrElse
                        (nm.Length >= 16 AndAlso Trim(text).StartsWith(nm, StringComparison.OrdinalIgnoreCase)) Then
                         SecSymbol = r.sMaSecSymbol : SecName = r.sMaSecName : SecFileName = r.sMaSecFileName
                         r.CloseDirectory()
@@ -367,7 +367,7 @@ Namespace Global.METALIBLib
                 Loop
                 r.CloseDirectory()
             Next
-            Return False
+            Throw New ArgumentException("Security not found: " & text)
         End Function
 
         ''' <summary>Ends the search; the results stay readable.</summary>
