@@ -86,7 +86,7 @@ Public Class frmDownloadUpdates
 
             Module1.MetaDataDatabase = My.Computer.FileSystem.SpecialDirectories.Desktop & "\Meta-Data_Setup.exe"
 
-            If DNLD.DownloadFile(Module1.MetaDataDatabase, "http:\\www.updates-server.example\download\Meta-Data_Setup.exe", True, 100000, x, sBuf2, sBuf1) Then
+            If DNLD.DownloadFile(Module1.MetaDataUpdates, "http:\\www.updates-server.example\download\Meta-Data_Setup.exe", True, 100000, x, sBuf2, sBuf1) Then
                 My.Application.DoEvents()
 
                 Module1.MetaDataUpdatesDownloadComplete = True
