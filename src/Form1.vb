@@ -63,7 +63,7 @@ Public Class Form1
         Dim sttomon As String = "12"
         Dim sttoyer As String = "2008"
         Dim frmdte As String = "01-01-2007"
-        Dim todte As String = ServerDate.Date
+        Dim todte As String = Format(ServerDate.Date, "dd-MM-yyyy")
         Dim stindex As String = ComboBox1.Text
         Dim stpath As String = "/marketinfo/indices/histdata/historicalindices.jsp"
         Dim stdownloadpath As String = "http://www.nseindia.com/content/indices/histdata/"
