@@ -31,7 +31,7 @@ Public Module TestSupport
     ' A fresh system folder holding the program's winmdo.dat, as the program's GetSystemDirectory answers it.
     Public Function NewSystemFolder() As String
         Dim Folder As String = NewFolder()
-        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Portfolio).Assembly.Location), "winmdo.dat"), Path.Combine(Folder, "winmdo.dat"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "winmdo.dat"), Path.Combine(Folder, "winmdo.dat"))
         Environment.SetEnvironmentVariable("META_DATA_SYSDIR", Folder)
         Return Folder
     End Function
