@@ -46,6 +46,7 @@ Public Class frmUpdateSecurities
     Private Sub frmUpdateSecurities_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         MetaDataDatabaseDownloadComplete = False
+        ThreadCompletedfrmUS = False
         Application.DoEvents()
 
         pctRoll.Visible = False
