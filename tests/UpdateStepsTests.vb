@@ -184,15 +184,17 @@ Public Class UpdateStepsTests
         Assert.Equal(Today, CDate(GetLastUpdationDateFromDATfile(Root)))
     End Sub
 
-    Private Shared Sub Click(ByVal Form As Meta_Data, ByVal Handler As String)
-        GetType(Meta_Data).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Form, {Nothing, EventArgs.Empty})
-    End Sub
+    ' Clicks a button of the step form as its user does (not called from frmMain); answers its message boxes.
+    Private Shared Function Click(ByVal Handler As String) As List(Of String)
+        CalledFromFrmMain = False
+        Return AnswerMessageBoxes(Sub() GetType(Meta_Data).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Forms.Meta_Data, {Nothing, EventArgs.Empty}))
+    End Function
 
     <Fact>
     Public Sub StepFormButton3DeletesTheDownloadedListFiles()
         Prepare()
         Step1()
-        Click(Forms.Meta_Data, "Button3_Click")
+        Assert.Equal({"Done"}, Click("Button3_Click"))
         Assert.False(File.Exists(FileEquityList) Or File.Exists(FileNiftyList) Or File.Exists(FileChangeInName) Or File.Exists(FileChangeInSymbol))
     End Sub
 
@@ -200,7 +202,7 @@ Public Class UpdateStepsTests
     Public Sub StepFormButton5CreatesNewEqSecuritiesListedAfter2009()
         Prepare()
         Step1()
-        Click(Forms.Meta_Data, "Button5_Click")
+        Assert.Equal({"Done"}, Click("Button5_Click"))
         Assert.Equal("NEWCO LIMITED", New Portfolio(Root & "\NSE\A-Z\MNO", True).Security("NEWCO").GetName.Trim())
         Assert.Equal("", FindSecuritySymbol("OLDCO"))
         Assert.Equal({"NEWCO"}, Forms.Meta_Data.lstSymbolsNotUpdated.Items.Cast(Of String))
@@ -211,7 +213,7 @@ Public Class UpdateStepsTests
         Prepare()
         Forms.Meta_Data.lstToBeDeleted.Items.Clear()
         Forms.Meta_Data.lstToBeDeleted.Items.Add("SBIN".PadRight(14) & Root & "\NSE\A-Z\STU")
-        Click(Forms.Meta_Data, "Button9_Click")
+        Assert.Empty(Click("Button9_Click"))
         Assert.Null(Quotes("A-Z\STU", "SBIN"))
         Assert.NotNull(Quotes("A-Z\STU", "TCS"))
     End Sub
