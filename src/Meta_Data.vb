@@ -83,6 +83,8 @@ Public Class Meta_Data
         Dim regMetaDaata As New METALIBLib.MLRegistration
         Call regMetaDaata.SetRegistrationInfo("Sample User", "YOUR_METALIB_LICENSE_KEY")
         Me.Owner = frmMain
+        ' Button6's index requests are taken by frmUpdateSecurities' Timer3.
+        frmUpdateSecurities.Timer3.Start()
     End Sub
 
     Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -478,11 +480,14 @@ Public Class Meta_Data
                 inetFromDate = sFromDate
                 inetToDate = sToDateS
                 inetGetINDICESCompleted = False
-                ' This loop processes no messages. It ends only when inetGetINDICESCompleted is
-                ' set True from outside this loop.
+                inetINDICESUpdated = False
+                ' This loop ends only when inetGetINDICESCompleted is set True by frmUpdateSecurities'
+                ' Timer3, on the window's thread (whose messages it processes when run from this form).
                 Do Until inetGetINDICESCompleted = True
+                    My.Application.DoEvents()
                 Loop
                 My.Application.DoEvents()
+                If inetINDICESUpdated = False Then lstIndicesNOTDownloaded.Items.Add(sSecurityName)
             Loop
             .CloseDirectory()
 

@@ -90,6 +90,7 @@ Partial Module Module1
     Public inetFromDate As String = ""
     Public inetToDate As String = ""
     Public inetGetINDICESCompleted As Boolean = False
+    Public inetINDICESUpdated As Boolean = False
 
 
     Public JustChekingInternetConnection As Boolean = False
@@ -1946,6 +1947,7 @@ Last:
         Dim NSESYM2 As String = Replace(NDX, " ", "")
         Application.DoEvents()
         On Error Resume Next
+        inetINDICESUpdated = True
 
     End Sub
     Public Sub UpdateLastUpdationDateFile(ByVal DT As String)

@@ -100,13 +100,34 @@ Public Class UpdateStepsTests
         AddSecurity(Root & "\NSE\INDICES", "CNXBANK", "CNX BANK", Today.AddDays(-10), 5)
         ServeNse("ind/CNX IT.csv", "Date,Open,High,Low,Close,Shares Traded" & vbCrLf & D(Today.AddDays(-1)) & ",500,510,490,505,7000" & vbCrLf)
         Dim Visible As frmUpdateSecurities = Forms.frmUpdateSecurities  ' its Timer3 takes the index requests
-        Dim Worker As New Thread(Sub() Step2())
-        Worker.Start()
-        Do While Worker.IsAlive
-            Application.DoEvents()
-        Loop
+        Dim Listed As String() = Nothing
+        Dim Worker As New Thread(Sub()
+                                     Step2()
+                                     Listed = Global.META_DATA.My.MyProject.Forms.Meta_Data.lstIndicesNOTDownloaded.Items.Cast(Of String).ToArray()
+                                 End Sub)
+        Dim Shown As List(Of String) = AnswerMessageBoxes(Sub()
+                                                              Worker.Start()
+                                                              Do While Worker.IsAlive
+                                                                  Application.DoEvents()
+                                                              Loop
+                                                          End Sub)
         Assert.Equal(Today.AddDays(-1), Quotes("INDICES", "CNXIT").Last.QDate)
         Assert.Equal(5, Quotes("INDICES", "CNXBANK").Count)
+        Assert.Equal({"CNX BANK"}, Listed.Select(Function(N) Trim(N)))
+        Assert.Contains("CNX BANK", Assert.Single(Shown))
+    End Sub
+
+    <Fact>
+    Public Sub StepFormButton6TakesTheIndicesThroughTheUpdateWindowsTimer()
+        Prepare()
+        Step1()
+        AddSecurity(Root & "\NSE\INDICES", "CNXIT", "CNX IT", Today.AddDays(-10), 5)
+        ServeNse("ind/CNX IT.csv", "Date,Open,High,Low,Close,Shares Traded" & vbCrLf & D(Today.AddDays(-1)) & ",500,510,490,505,7000" & vbCrLf)
+        Forms.Meta_Data.Show()
+        Assert.Equal({"Done"}, Click("Button6_Click"))
+        CalledFromFrmMain = True
+        Forms.Meta_Data.Close()
+        Assert.Equal(Today.AddDays(-1), Quotes("INDICES", "CNXIT").Last.QDate)
     End Sub
 
     <Fact>
