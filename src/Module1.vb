@@ -2242,7 +2242,7 @@ Last:
     End Function
     Private Function IsPathInsideFolder(ByVal BaseFolder As String, ByVal Candidate As String) As Boolean
         Try
-            Dim BaseFull As String = System.IO.Path.GetFullPath(BaseFolder).TrimEnd("\"c) & "\"
+            Dim BaseFull As String = System.IO.Path.GetFullPath(BaseFolder).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
             Dim FullName As String = System.IO.Path.GetFullPath(Candidate)
             Return FullName.StartsWith(BaseFull, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception

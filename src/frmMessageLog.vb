@@ -239,7 +239,7 @@ Public Class frmMessageLog
             frmMessage.pctMessage.Visible = True
 
             If My.Computer.FileSystem.FileExists(DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("PictureName").Value) Then
-                frmMessage.pctMessage.Load(DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("PictureName").Value)
+                frmMessage.pctMessage.Load(System.IO.Path.GetFullPath(DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("PictureName").Value))
             Else
                 ' If the picture or document file is gone, an error is shown instead of the
                 ' dialog.
