@@ -80,6 +80,7 @@ Public Class GroupsSplitsSearchTests
         If AdjustmentType = "Split" Then Forms.frmStockSplits.nudFromRs.Value = A : Forms.frmStockSplits.nudToRs.Value = B
         Assert.Contains(If(AdjustmentType = "Bonus", "Received 1 Share for Every 2 Shares", "Received 4 Shares for Every 1 Share"), Forms.frmStockSplits.txtMeaning.Text)
         AnswerMessageBoxes(Sub() Click(Forms.frmStockSplits, "btnAdjust_Click"), DialogResult.Yes)
+        Forms.frmStockSplits.Close()
     End Sub
 
     <Fact>

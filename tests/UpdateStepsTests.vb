@@ -5,6 +5,7 @@ Imports System.Reflection
 ' Job tests of Download Data From Web (Step1..Step6 of mdlStepByStepUpdation, as frmUpdateSecurities
 ' runs them) and the step form's own buttons 3, 5 and 9, on a small data tree and stand-in NSE files.
 Public Class UpdateStepsTests
+    Implements IDisposable
 
     Private Shared ReadOnly Forms As Global.META_DATA.My.MyProject.MyForms = Global.META_DATA.My.MyProject.Forms
     Private ReadOnly Today As Date = Now.Date
@@ -59,6 +60,12 @@ Public Class UpdateStepsTests
         ServeNse(Name(Today.AddDays(-2)) & ".zip", Zip(Name(Today.AddDays(-2)).Substring(3), Cm(Today.AddDays(-2))))
         ServeNse(Name(Today), Cm(Today))
         ServeNse(Name(Today) & ".zip", Zip(Name(Today).Substring(3), Cm(Today)))
+    End Sub
+
+    ' While the update window lives, its Timer1 shows LSTUpdationDT in frmMain: each test ends both.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        LSTUpdationDT = ""
+        Forms.frmUpdateSecurities = Nothing
     End Sub
 
     Private Function Quotes(ByVal Folder As String, ByVal Symbol As String) As List(Of Quote)
