@@ -90,6 +90,7 @@ Partial Module Module1
     Public inetFromDate As String = ""
     Public inetToDate As String = ""
     Public inetGetINDICESCompleted As Boolean = False
+    Public inetINDICESUpdated As Boolean = False
 
 
     Public JustChekingInternetConnection As Boolean = False
@@ -1946,6 +1947,7 @@ Last:
         Dim NSESYM2 As String = Replace(NDX, " ", "")
         Application.DoEvents()
         On Error Resume Next
+        inetINDICESUpdated = True
 
     End Sub
     Public Sub UpdateLastUpdationDateFile(ByVal DT As String)
@@ -2242,7 +2244,7 @@ Last:
     End Function
     Private Function IsPathInsideFolder(ByVal BaseFolder As String, ByVal Candidate As String) As Boolean
         Try
-            Dim BaseFull As String = System.IO.Path.GetFullPath(BaseFolder).TrimEnd("\"c) & "\"
+            Dim BaseFull As String = System.IO.Path.GetFullPath(BaseFolder).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
             Dim FullName As String = System.IO.Path.GetFullPath(Candidate)
             Return FullName.StartsWith(BaseFull, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
