@@ -313,10 +313,15 @@ Public Class cDownload
         Dim strRemotePath As String = Left(strRemoteFilePath, Len(strRemoteFilePath) - Len(strRemoteFile))
         m_ServerAddress = strRemotePath
         m_LocalDirectory = strLocalPath
-        DownloadFile = DownloadFile(strRemoteFile, strPageAuthName, strPageAuthPassword, Return_ErrNum, Return_ErrSrc, Return_ErrDesc)
         ' The file is saved under the remote name and then renamed. The case-insensitive compare
-        ' means a name differing only in case keeps the remote spelling.
-        If UCase(strLocalFile) <> UCase(strRemoteFile) Then IO.File.Move(strLocalPath & strRemoteFile, strLocalPath & strLocalFile)
+        ' means a name differing only in case keeps the remote spelling. An existing file of the
+        ' local name is overwritten or refused (error 58) as for the remote name.
+        If UCase(strLocalFile) <> UCase(strRemoteFile) And IO.File.Exists(strLocalPath & strLocalFile) Then
+            If m_OverwriteIfExists = False Then Err.Raise(58, "cDownload >> DownloadFile", "File already exists")
+            IO.File.Delete(strLocalPath & strLocalFile)
+        End If
+        DownloadFile = DownloadFile(strRemoteFile, strPageAuthName, strPageAuthPassword, Return_ErrNum, Return_ErrSrc, Return_ErrDesc)
+        If DownloadFile And UCase(strLocalFile) <> UCase(strRemoteFile) Then IO.File.Move(strLocalPath & strRemoteFile, strLocalPath & strLocalFile)
         Exit Function
 ErrHnd:
         Return_ErrNum = Err.Number

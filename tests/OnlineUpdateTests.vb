@@ -154,11 +154,11 @@ Public Class OnlineUpdateTests
         Dim Name As String = NewSymbol() & ".exe"
         Serve("www.updates-server.example", "download/" & Name, New Byte(10000) {})
         Dim Served As Date = File.GetLastWriteTime(Path.Combine(StubData, "www.updates-server.example", "download", Name))
-        Dim Target As String = Path.Combine(NewFolder(), "new", Name)
+        Dim Target As String = Path.Combine(NewFolder(), "new", "local-" & Name) ' saved under the remote name, then renamed
         Dim D As New cDownload With {.BufferSize = 4096}
         Dim Received As New List(Of Long)
         AddHandler D.DownloadProgress, Sub(Min, Max, Value, Left, Speed, Seconds) Received.Add(Value)
-        Dim ErrNum As Integer
+        Dim ErrNum As Integer, ErrSrc As String = "", ErrDesc As String = ""
         Assert.True(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, False, 10000, ErrNum))
         Assert.True(Received.Count > 1)
         Assert.Equal(10001L, Received.Last())
@@ -167,8 +167,9 @@ Public Class OnlineUpdateTests
         Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, False, 10000, ErrNum))
         Assert.Equal(58, ErrNum)
         Assert.True(D.DownloadFile(Target, "http://www.updates-server.example/download/" & Name, True, 10000, ErrNum))
-        Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/missing-" & Name, True, 10000, ErrNum))
+        Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/missing-" & Name, True, 10000, ErrNum, ErrSrc, ErrDesc))
         Assert.NotEqual(0, ErrNum)
+        Assert.Contains("404", ErrDesc)
     End Sub
 
 End Class
