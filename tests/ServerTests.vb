@@ -5,9 +5,10 @@ Imports System.Windows.Forms
 ' checks that the licence tables refuse, and a file fetched over https.
 Public Class ServerTests
 
-    Private Shared Sub Click(ByVal Form As Form, ByVal Handler As String)
-        Form.GetType.GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {Form, EventArgs.Empty})
-    End Sub
+    ' Clicks the form's Verify button; returns the one message box it shows.
+    Private Shared Function Verify(ByVal Form As Form) As String
+        Return AnswerMessageBoxes(Sub() Form.GetType.GetMethod("btnVerify_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {Form, EventArgs.Empty})).Single()
+    End Function
 
     <Fact>
     Public Sub CheckForInternetConnectionAndOpenWebConnectionReachTheWebDatabase()
@@ -37,8 +38,7 @@ Public Class ServerTests
         SubscriptionRenewal = False
         Using Form As New frmUserID
             Form.txtUSERID.Text = "ABC123-MD01"
-            Dim Shown As List(Of String) = AnswerMessageBoxes(Sub() Click(Form, "btnVerify_Click"))
-            Assert.Contains("InCorrect USER ID", Shown.Single())
+            Assert.Contains("InCorrect USER ID", Verify(Form))
         End Using
     End Sub
 
@@ -48,8 +48,7 @@ Public Class ServerTests
         Using Form As New frmRe_Registration
             Form.txtUSERID.Text = "ABC123-MD01"
             Form.txtEmail.Text = "user@example.com"
-            Dim Shown As List(Of String) = AnswerMessageBoxes(Sub() Click(Form, "btnVerify_Click"))
-            Assert.Contains("COULD NOT be Verified", Shown.Single())
+            Assert.Contains("COULD NOT be Verified", Verify(Form))
         End Using
     End Sub
 
@@ -61,8 +60,7 @@ Public Class ServerTests
         Using Form As New frmRe_Registration
             Form.txtUSERID.Text = UserID
             Form.txtEmail.Text = Email
-            Dim Shown As List(Of String) = AnswerMessageBoxes(Sub() Click(Form, "btnVerify_Click"))
-            Assert.StartsWith(Message, Shown.Single())
+            Assert.StartsWith(Message, Verify(Form))
         End Using
     End Sub
 
