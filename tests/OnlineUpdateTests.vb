@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ' Job tests of the library's online update (Metafile.Update, Portfolio.Update through SUTC) against
 ' the quote stand-in, and of Data and cDownload as callers use them.
 Public Class OnlineUpdateTests
@@ -31,7 +29,7 @@ Public Class OnlineUpdateTests
     Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
         Dim Until As Date = Now.AddSeconds(30)
         Do Until Condition() OrElse Now > Until
-            Thread.Sleep(10)
+            Threading.Thread.Sleep(10)
         Loop
         Assert.True(Condition())
     End Sub
@@ -96,7 +94,7 @@ Public Class OnlineUpdateTests
         Dim A As String = NewSymbol(), B As String = NewSymbol()
         Dim P As Portfolio = NewPortfolio(A, B)
         P.ThreadCount = 1
-        Using Hold As New Mutex(False, "Data File " & B)
+        Using Hold As New Threading.Mutex(False, "Data File " & B)
             Hold.WaitOne()
             Assert.Equal(0L, P.Update())
             WaitFor(Function() P.UpdatingSecurities.Contains(B))
@@ -116,11 +114,11 @@ Public Class OnlineUpdateTests
         Dim A As String = NewSymbol(), B As String = NewSymbol(), C As String = NewSymbol()
         Dim P As Portfolio = NewPortfolio(A, B, C)
         P.ThreadCount = 1
-        Using Hold As New Mutex(False, "Data File " & B)
+        Using Hold As New Threading.Mutex(False, "Data File " & B)
             Hold.WaitOne()
             P.Update()
             WaitFor(Function() P.UpdatingSecurities.Contains(B))
-            Thread.Sleep(300) ' B's worker started (aborted before its start, the update would wait for it forever)
+            Threading.Thread.Sleep(300) ' B's worker started (aborted before its start, the update would wait for it forever)
             P.StopUpdate()
             Hold.ReleaseMutex()
         End Using

@@ -1,13 +1,10 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ' Job tests of the program's calls to the stand-in servers: the web database, the registration
 ' checks that the licence tables refuse, and a file fetched over https.
 Public Class ServerTests
 
     ' Clicks the form's Verify button; returns the one message box it shows.
-    Private Shared Function Verify(ByVal Form As Form) As String
-        Return AnswerMessageBoxes(Sub() Form.GetType.GetMethod("btnVerify_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {Form, EventArgs.Empty})).Single()
+    Private Shared Function Verify(ByVal Form As Windows.Forms.Form) As String
+        Return AnswerMessageBoxes(Sub() Form.GetType.GetMethod("btnVerify_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, {Form, EventArgs.Empty})).Single()
     End Function
 
     <Fact>
@@ -27,7 +24,7 @@ Public Class ServerTests
         NewWebDatabase()
         Environment.SetEnvironmentVariable("META_DATA_WEBDB", Nothing)
         Dim Result As Boolean = True
-        Dim Shown As List(Of String) = AnswerMessageBoxes(Sub() Result = OpenWebConnection(), DialogResult.Cancel)
+        Dim Shown As List(Of String) = AnswerMessageBoxes(Sub() Result = OpenWebConnection(), Windows.Forms.DialogResult.Cancel)
         Assert.False(Result)
         Assert.Contains("Unable to Connect to Web Server", Shown.Single())
     End Sub
