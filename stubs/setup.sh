@@ -18,6 +18,8 @@ stop_server() {
     kill "$(cat "$ST/server.pid")" 2>/dev/null || true
     rm -f "$ST/server.pid"
   fi
+  # A server started from another checkout holds the ports too.
+  pkill -f "StubServer.exe" 2>/dev/null || true
 }
 
 if [ "$1" = "stop" ]; then stop_server; exit 0; fi
@@ -33,7 +35,7 @@ done
 # 2. A local CA and a server certificate for all the names; the CA trusted system-wide and by Mono.
 if [ ! -f "$ST/server.pfx" ]; then
   SAN="subjectAltName=$(printf 'DNS:%s,' $HOSTS | sed 's/,$//')"
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=Meta-Data stub CA" \
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=Meta-Data stub CA $(date +%s)" \
     -keyout "$ST/ca.key" -out "$ST/ca.crt" 2>/dev/null
   openssl req -newkey rsa:2048 -nodes -subj "/CN=downloads.example" \
     -keyout "$ST/server.key" -out "$ST/server.csr" 2>/dev/null
