@@ -1,14 +1,7 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ' Job tests of the security groups (frmGroups), the bonus and split adjustment (frmStockSplits with
 ' frmSelectSecurity and frmSearchSecurity) and the security search, behind the registration check:
 ' the forms are opened and their handlers called as the program's buttons call them.
 Public Class GroupsSplitsSearchTests
-
-    Private Shared Sub Click(ByVal Target As Form, ByVal Handler As String)
-        Target.GetType.GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {Nothing, EventArgs.Empty})
-    End Sub
 
     Private Shared ReadOnly Forms As Global.META_DATA.My.MyProject.MyForms = Global.META_DATA.My.MyProject.Forms
 
@@ -38,16 +31,7 @@ Public Class GroupsSplitsSearchTests
 
         ' The double-click shows the group's securities in frmGroupSecurities (closed here once shown).
         Dim Shown As frmGroupSecurities = Nothing
-        Dim Closer As New Timer With {.Interval = 100}
-        AddHandler Closer.Tick, Sub()
-                                    For Each W As frmGroupSecurities In Application.OpenForms.OfType(Of frmGroupSecurities).ToArray
-                                        Shown = W
-                                        W.Close()
-                                    Next
-                                End Sub
-        Closer.Start()
-        Click(F, "CheckedListBox1_DoubleClick")
-        Closer.Stop()
+        Assert.Equal({"frmGroupSecurities"}, FormsOpenedBy(Sub() Click(F, "CheckedListBox1_DoubleClick"), Sub(W) Shown = CType(W, frmGroupSecurities)))
         Assert.Equal("ELDELIN - Cement", Shown.txtName.Text)
         Assert.Equal({"ABB LTD|ABB", "ACC LTD|ACC"}, Shown.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(0).Value & "|" & R.Cells(1).Value).ToArray)
 

@@ -1,35 +1,6 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ' Job tests of the main window: its start-up state behind the registration check (nothing here
 ' registers), the chosen data folder, and the joins from its buttons to each screen.
 Public Class MainWindowTests
-
-    ' Runs Action; each form that it opens is recorded by name, handed to Answer, and closed.
-    Private Shared Function FormsOpenedBy(ByVal Action As Action, Optional ByVal Answer As Action(Of Form) = Nothing) As List(Of String)
-        Dim Before As New List(Of Form)(Application.OpenForms.Cast(Of Form))
-        Dim Opened As New List(Of String)
-        Dim Watcher As New Timer With {.Interval = 100}
-        AddHandler Watcher.Tick, Sub()
-                                     Dim Top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Visible AndAlso Not Before.Contains(F))
-                                     If Top Is Nothing Then Exit Sub
-                                     Opened.Add(Top.Name & If(Top.Name = "frmStockSplits", ":" & SecurityAdjustmentType, "") & If(Top.Name = "frmUserID", ":" & SubscriptionRenewal, ""))
-                                     If Answer IsNot Nothing Then Answer(Top)
-                                     If Not Top.IsDisposed Then Top.Close()
-                                 End Sub
-        Watcher.Start()
-        Try
-            Action()
-        Finally
-            Watcher.Stop()
-            Watcher.Dispose()
-        End Try
-        Return Opened
-    End Function
-
-    Private Shared Sub Click(ByVal Main As frmMain, ByVal Handler As String)
-        GetType(frmMain).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, EventArgs.Empty})
-    End Sub
 
     Private Shared Function StartMainWindow(ByVal Folder As String) As frmMain
         NewSystemFolder()

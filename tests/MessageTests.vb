@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports Mono.Data.Sqlite
-
 ' Job tests of the messages behind the registration check: frmMessageLog lists, views (frmMessage),
 ' deletes and checks for new messages, on a fresh system folder's winmd.dat and a fresh web database.
 Public Class MessageTests
@@ -50,10 +46,6 @@ Public Class MessageTests
         Return Log
     End Function
 
-    Private Sub Click(ByVal Log As frmMessageLog, ByVal Handler As String)
-        GetType(frmMessageLog).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Log, {Nothing, EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub ListShowsMessagesNotDeletedNewestFirstWithUnreadMark()
         NewMessages({"2026-12-10 00:00:00", "Old and read", "a", "", "", True, False},
@@ -82,16 +74,11 @@ Public Class MessageTests
         Query("insert into MESSAGES ([Date],[Subject],[MSGText],[PictureName],[RTFName]) values ('2026-12-12 00:00:00','Hello','Plain text',?,?)", SysDir & "\mdm\p.png", SysDir & "\mdm\r.rtf")
         Dim Log As frmMessageLog = OpenLog()
         Dim Seen As New List(Of String)
-        Dim Watcher As New Timer With {.Interval = 100}
-        AddHandler Watcher.Tick, Sub()
-                                     For Each F As frmMessage In Application.OpenForms.OfType(Of frmMessage).ToArray()
-                                         Seen.AddRange({F.lblDate.Text, F.lblSubject.Text, F.txtMessage.Text, CStr(F.pctMessage.Image IsNot Nothing), F.rtbMessage.Text.Trim()})
-                                         F.Close()
-                                     Next
-                                 End Sub
-        Watcher.Start()
-        Assert.Empty(AnswerMessageBoxes(Sub() Click(Log, "DataGridView1_DoubleClick")))
-        Watcher.Dispose()
+        Assert.Equal({"frmMessage"}, FormsOpenedBy(Sub() Click(Log, "DataGridView1_DoubleClick"),
+                                                   Sub(W)
+                                                       Dim F As frmMessage = CType(W, frmMessage)
+                                                       Seen.AddRange({F.lblDate.Text, F.lblSubject.Text, F.txtMessage.Text, CStr(F.pctMessage.Image IsNot Nothing), F.rtbMessage.Text.Trim()})
+                                                   End Sub))
         Assert.Equal({"12-Dec-2026", "Hello", "Plain text", "True", "Formatted news"}, Seen)
         Assert.Same(Log.pctMailSeen.BackgroundImage, Log.DataGridView1.Rows(0).Cells(0).Value)
         Assert.True(Log.cmdDelete.Visible)

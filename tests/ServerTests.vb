@@ -4,7 +4,7 @@ Public Class ServerTests
 
     ' Clicks the form's Verify button; returns the one message box it shows.
     Private Shared Function Verify(ByVal Form As Windows.Forms.Form) As String
-        Return AnswerMessageBoxes(Sub() Form.GetType.GetMethod("btnVerify_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form, {Form, EventArgs.Empty})).Single()
+        Return AnswerMessageBoxes(Sub() Click(Form, "btnVerify_Click")).Single()
     End Function
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 ' Shared helpers of the job tests: scratch folders, the program's system folder and web database,
 ' the stand-in server's data folder, and message boxes answered and recorded instead of blocking.
 Public Module TestSupport
@@ -104,5 +102,33 @@ Public Module TestSupport
         End Try
         Return Shown
     End Function
+
+    ' Runs Action; each form that it opens is recorded by name (frmStockSplits and frmUserID with the
+    ' adjustment type or renewal flag they open with), handed to Answer, and closed.
+    Public Function FormsOpenedBy(ByVal Action As Action, Optional ByVal Answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim Before As New List(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim Opened As New List(Of String)
+        Dim Watcher As New Timer With {.Interval = 100}
+        AddHandler Watcher.Tick, Sub()
+                                     Dim Top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Visible AndAlso Not Before.Contains(F))
+                                     If Top Is Nothing Then Exit Sub
+                                     Opened.Add(Top.Name & If(Top.Name = "frmStockSplits", ":" & SecurityAdjustmentType, "") & If(Top.Name = "frmUserID", ":" & SubscriptionRenewal, ""))
+                                     If Answer IsNot Nothing Then Answer(Top)
+                                     If Not Top.IsDisposed Then Top.Close()
+                                 End Sub
+        Watcher.Start()
+        Try
+            Action()
+        Finally
+            Watcher.Stop()
+            Watcher.Dispose()
+        End Try
+        Return Opened
+    End Function
+
+    ' Calls a form's event handler (most are Private) as its control's event does.
+    Public Sub Click(ByVal Target As Object, ByVal Handler As String)
+        Target.GetType.GetMethod(Handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(Target, {Target, EventArgs.Empty})
+    End Sub
 
 End Module

@@ -1,7 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Threading
-Imports System.Reflection
-
 ' Job tests of Download Data From Web (Step1..Step6 of mdlStepByStepUpdation, as frmUpdateSecurities
 ' runs them) and the step form's own buttons 3, 5 and 9, on a small data tree and stand-in NSE files.
 Public Class UpdateStepsTests
@@ -108,7 +104,7 @@ Public Class UpdateStepsTests
         ServeNse("ind/CNX IT.csv", "Date,Open,High,Low,Close,Shares Traded" & vbCrLf & D(Today.AddDays(-1)) & ",500,510,490,505,7000" & vbCrLf)
         Dim Visible As frmUpdateSecurities = Forms.frmUpdateSecurities  ' its Timer3 takes the index requests
         Dim Listed As String() = Nothing
-        Dim Worker As New Thread(Sub()
+        Dim Worker As New Threading.Thread(Sub()
                                      Step2()
                                      Listed = Global.META_DATA.My.MyProject.Forms.Meta_Data.lstIndicesNOTDownloaded.Items.Cast(Of String).ToArray()
                                  End Sub)
@@ -215,7 +211,7 @@ Public Class UpdateStepsTests
     ' Clicks a button of the step form as its user does (not called from frmMain); answers its message boxes.
     Private Shared Function Click(ByVal Handler As String) As List(Of String)
         CalledFromFrmMain = False
-        Return AnswerMessageBoxes(Sub() GetType(Meta_Data).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Forms.Meta_Data, {Nothing, EventArgs.Empty}))
+        Return AnswerMessageBoxes(Sub() TestSupport.Click(Forms.Meta_Data, Handler))
     End Function
 
     <Fact>
