@@ -29,7 +29,7 @@ Imports System.IO
         'now open our file write data, close file, set sec back to un-loaded
         Try
 
-            stream = New FileStream(Filename, FileMode.OpenOrCreate)
+            stream = New FileStream(Filename, FileMode.Create)
             sWriter = New StreamWriter(stream)
 
             'write a header record 

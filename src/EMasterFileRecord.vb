@@ -52,8 +52,8 @@ Friend Class EMasterFileRecord
                  MFD.SYMBOL_LEN)
 
         issueName = readString(data, _
-                               byte_offset + MFD.FILLER10, _
-                               MFD.FILLER10_LEN - 1)
+                               byte_offset + MFD.FILLER10 - 1, _
+                               MFD.FILLER10_LEN)
 
         timeFrame = Chr(data(byte_offset + MFD.TIME_FRAME))
         firstDate = readDate(CVStofloat(data, _

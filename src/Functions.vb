@@ -382,6 +382,8 @@ Module Functions
         Array.Copy(dividend, 0, bytes, emfd.DIVIDEND_RATE_0, 4)
 
         Array.Copy(filler10, 0, bytes, emfd.FILLER10, emfd.FILLER10_LEN)
+        ' The long name lies from the byte before FILLER10 to the end of the record.
+        Array.Copy(Pad(StringtoByteArray(emfr.issueName), emfd.FILLER10_LEN), 0, bytes, emfd.FILLER10 - 1, emfd.FILLER10_LEN + 1)
         Return bytes
 
     End Function

@@ -257,9 +257,9 @@ Public Class Metafile
             If Name = "6" Then
                 Name = mfr.issueName
             Else
-                ' The result is the first character of the MASTER name followed by the EMASTER
-                ' name without its last character. For example, "Xyz" and "abcd" give "Xabc".
-                Name = Mid(mfr.issueName, 1, 1) & Mid(emfr.issueName, 1, Len(emfr.issueName) - 1)
+                ' The EMASTER long name is the whole name; the MASTER one holds its first 16
+                ' characters.
+                Name = emfr.issueName
             End If
         Else
             Name = mfr.issueName
@@ -659,6 +659,7 @@ Public Class Metafile
                         UBound = UBound + 1
                     Next
                     LDate = QuoteData(QuoteData.Length - 1).QDate
+                    DataLoaded = True
                     Return QData.Length
                 Else
                     LastUpdQuoteCount = QData.Length
@@ -980,6 +981,7 @@ Public Class Metafile
                 WriteTo(fixedDateFieldX, Path.GetDirectoryName(SaveTo), "XMASTER", MasterLoc, False)
                 xlock.ReleaseMutex()
 
+                If Not QuoteData Is Nothing Then
                 Dim barray() As Byte = QuoteByteArray(QuoteData, RecCount, StoredFields)
                 Dim Rc() As Byte = {0, 0}
                 Rc(0) = CByte((QuoteData.Length + 1) And 255)
@@ -990,6 +992,7 @@ Public Class Metafile
                 ' Quotes start at RecLen + 1, the one-based offset right after the header record.
                 WriteTo(barray, Path.GetDirectoryName(SaveTo), Path.GetFileName(SaveTo), RecLen + 1, False)
                 xlock.ReleaseMutex()
+                End If
             End If
         ElseIf TimeFrame = "I" Then
             If IsLocked(Path.GetDirectoryName(SaveTo)) And Not OverrideLocks Then
@@ -1127,14 +1130,16 @@ Public Class Metafile
             Next
             Dim nfb(1) As Byte
             Dim nnfb(1) As Byte
-            nfb(0) = Convert.ToByte((XM.Length + 1) And 255)
-            nfb(1) = Convert.ToByte(((XM.Length + 1) And 65280) >> 8)
+            nfb(0) = M(xmfd.NEXT_FILE_0)
+            nfb(1) = M(xmfd.NEXT_FILE_1)
             nnfb(0) = Convert.ToByte(XM.Length And 255)
             nnfb(1) = Convert.ToByte((XM.Length And 65280) >> 8)
             ' The remaining entry count goes to both NUM_FILES and NNUM_FILES. For example, 10
             ' entries with one removed gives 9.
             WriteTo(nnfb, Path.GetDirectoryName(File) & "\", "XMASTER", xmfd.NUM_FILES_0 + 1, False)
             WriteTo(nnfb, Path.GetDirectoryName(File) & "\", "XMASTER", xmfd.NNUM_FILES_0 + 1, False)
+            ' The next free file number of the old header is kept, so no data file is given out twice.
+            WriteTo(nfb, Path.GetDirectoryName(File) & "\", "XMASTER", xmfd.NEXT_FILE_0 + 1, False)
         Else
             mfd = New MasterFileDescriptor
             M = ReadFile(Path.GetDirectoryName(File) & "\MASTER")

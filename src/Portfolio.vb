@@ -413,6 +413,7 @@ Option Compare Text
                         End If
                     ElseIf UThreads(i).UpdateState = 0 Then
                         If curr < Stocks.Count Then
+                            Threading.Interlocked.Exchange(UCount, UCount + UThreads(i).UpdateCount) ' 0 unless it finished after the poll
                             SecUpd(i) = Stocks.Item(curr).symbol
                             UThreads(i) = New SUTC(Stocks.Item(curr), DefaultService, AdjustSplits, Use20Minutes)
                             UThreads(i).Thread.Priority = Threading.ThreadPriority.BelowNormal

@@ -187,7 +187,7 @@ Class XMasterFileRecord
         recordLength = 28
         recordCount = 7
 
-        issueName = Functions.readString(data, OFFSET + rec.ISSUE_NAME_0, rec.ISSUE_NAME_LEN)
+        issueName = readXString(data, OFFSET + rec.ISSUE_NAME_0, rec.ISSUE_NAME_LEN)
 
         firstDate = Functions.readDateCVSLng(data, OFFSET + rec.FIRST_DATE_0)
         lastDate = Functions.readDateCVSLng(data, OFFSET + rec.LAST_DATE_0)

@@ -40,6 +40,34 @@ Public Class LibraryTests
         Assert.NotEqual(-1, Copy.FindSecurityBySymbol("ABB"))
     End Sub
 
+    ' MASTER and EMASTER hold 255 securities (names of 17 characters whole in EMASTER); the rest go into XMASTER.
+    <Fact>
+    Public Sub PortfolioKeepsSecuritiesPast255InXMaster()
+        Dim Folder As String = NewFolder()
+        Dim P As New Portfolio(Folder, False)
+        For i As Integer = 1 To 257
+            Dim M As Metafile = P.NewSecurity("X" & i, "XTEST COMPANY " & i, #1/1/2026#)
+            M.AddQuote("05-Jan-2026", i, i + 1, i - 1, i, 0, 100 * i)
+            M.Save()
+        Next
+        Dim Reopened As New Portfolio(Folder, True)
+        Assert.Equal(257, Reopened.SecurityCount)
+        For Each i As Integer In {1, 255, 256, 257}
+            Dim M As Metafile = Reopened.Security("X" & i)
+            Assert.Equal("XTEST COMPANY " & i, M.GetName)
+            M.LoadQuotes()
+            Assert.Equal(1, CInt(M.CountQuotes))
+            Assert.Equal(CSng(i), M.GetQuote(#1/5/2026#).QClose)
+        Next
+        Reopened.Delete("X256")
+        Reopened.NewSecurity("Y1", "Y ONE", #1/1/2026#)
+        Reopened.NewSecurity("Y2", "Y TWO", #1/1/2026#)
+        Dim Final As New Portfolio(Folder, True)
+        Assert.Equal(258, Enumerable.Range(0, 258).Select(Function(i) Final.Security(i).FileName).Distinct().Count())
+        Final.Security("X257").LoadQuotes()
+        Assert.Equal(257.0!, Final.Security("X257").GetQuote(#1/5/2026#).QClose)
+    End Sub
+
     <Fact>
     Public Sub MetafileSortsWithoutDuplicatesSavesAndFindsByDate()
         Dim Folder As String = NewFolder()
@@ -47,6 +75,8 @@ Public Class LibraryTests
         Dim M As Metafile = P.NewSecurity("SBIN", "STATE BANK", #1/1/2026#)
         M.LoadQuotes()
         M.AddQuote("07-Jan-2026", 30, 31, 29, 30, 0, 300)
+        Assert.True(M.QuotesAreLoaded) ' the first quote of a security without quotes
+        Assert.Equal(1, CInt(M.CountQuotes))
         M.AddQuote("05-Jan-2026", 10, 11, 9, 10, 0, 100)
         M.AddQuote("06-Jan-2026", 20, 21, 19, 20, 0, 200)
         M.AddQuote("06-Jan-2026", 20, 21, 19, 20, 0, 200)
@@ -68,7 +98,9 @@ Public Class LibraryTests
         Dim C As New Converter
         Dim Csv As String = NewFolder() & "ITC.csv"
         Dim Xml As String = NewFolder() & "ITC.xml"
+        File.WriteAllLines(Csv, Enumerable.Repeat("01/01/2020,1,1,1,1,1,0", 20)) ' an export replaces an older, longer file
         C.MetaToDelimited(Original, Csv, ","c)
+        Assert.Equal(5, File.ReadAllLines(Csv).Length)
         C.MetaToXML(Original, Xml)
 
         ' The converter adds to a folder that already holds the MetaStock files.

@@ -109,6 +109,26 @@ Public Class OnlineUpdateTests
         Assert.Equal(8, CInt(StoredQuotes(P, B).CountQuotes))
     End Sub
 
+    ' Securities already up to date end at once, so slots 0-6 are handed on again and again while B, in
+    ' slot 7, fetches its days; it mostly ends while the other slots get their next workers, after the
+    ' poll looked at slot 7, and must be counted when slot 7 is handed on (uncounted, 5 runs in 6 lost it).
+    <Fact>
+    Public Sub PortfolioUpdateOnThreadsCountsAWorkerThatEndsWhileOtherSlotsAreHandedOn()
+        Dim Upto As Date = Now.Date.AddDays(If(Now.DayOfWeek = DayOfWeek.Sunday, -2, If(Now.DayOfWeek = DayOfWeek.Saturday, -1, 0)))
+        For Run As Integer = 1 To 5
+            Dim B As String = NewSymbol(), Others As String() = Enumerable.Range(1, 100).Select(Function(i) NewSymbol()).ToArray()
+            Dim P As Portfolio = NewPortfolio(Others.Take(7).Concat({B}).Concat(Others.Skip(7)).ToArray())
+            For Each Sym As String In Others
+                P.Security(Sym).AddQuote(Format(Upto, "dd-MMM-yyyy"), 1, 1, 1, 1, 0, 1)
+                P.Security(Sym).Save()
+            Next
+            P.ThreadCount = 8
+            P.Update()
+            WaitFor(Function() P.UpdatePercentage = 1 AndAlso P.UpdatingSecurities(0) Is Nothing) ' ended
+            Assert.Equal(5L, P.QuotesUpdated)
+        Next
+    End Sub
+
     <Fact>
     Public Sub StopUpdateStopsARunningUpdate()
         Dim A As String = NewSymbol(), B As String = NewSymbol(), C As String = NewSymbol()
