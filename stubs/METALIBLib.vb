@@ -304,11 +304,13 @@ Namespace Global.METALIBLib
                 If symbol IsNot Nothing Then PutText("XMASTER", x.MASTER_RECORD_LENGTH, n, x.SYMBOL_0, x.SYMBOL_LEN, symbol)
             Else
                 ' Both files get 16 characters of name and 14 of symbol (MASTER's widths): EMASTER's
-                ' time frame and dates follow its name field closely.
+                ' time frame and dates follow its name field closely. EMASTER's long name, at the
+                ' record's end, gets the whole name.
                 Dim md As New MasterFileDescriptor, ed As New EMasterFileDescriptor
                 If name IsNot Nothing Then
                     PutText("MASTER", md.MASTER_RECORD_LENGTH, n, md.ISSUE_NAME_0, md.ISSUE_NAME_LEN, name)
                     PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.ISSUE_NAME_0, md.ISSUE_NAME_LEN, name)
+                    PutText("EMASTER", ed.MASTER_RECORD_LENGTH, n, ed.FILLER10 - 1, ed.FILLER10_LEN + 1, name)
                 End If
                 If symbol IsNot Nothing Then
                     PutText("MASTER", md.MASTER_RECORD_LENGTH, n, md.SYMBOL_0, md.SYMBOL_LEN, symbol)
