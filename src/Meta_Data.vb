@@ -135,8 +135,8 @@ Public Class Meta_Data
             lstListFilesNOTDownloaded.Items.Add("namechange.csv")
         End If
 
-        ' Runs after EQUITY_L.csv has been fetched into FileEquityList.
-        Call UpdateMappingTableWithEquityList()
+        ' Runs after EQUITY_L.csv has been fetched into FileEquityList, and only when it was.
+        If My.Computer.FileSystem.FileExists(FileEquityList) Then Call UpdateMappingTableWithEquityList()
 
         SubDir = strSys.ToString & "\mdsg"
 
@@ -771,7 +771,8 @@ Public Class Meta_Data
             End If
         Next iCounter
 
-        ' Skipped entirely when no NSE day file was found for any date in the range.
+        ' A-Z and NIFTY are skipped when no NSE day file was found for any date in the range;
+        ' INDICES, to which Step2 adds the index rows on every run, is always sorted.
         If bUpdated = True Then
             TextMain = "Optimizing DataBase..."
             sMDFolderPath = ""
@@ -972,6 +973,7 @@ Public Class Meta_Data
                 objWriterN = Nothing
                 My.Application.DoEvents()
             Next iSecCounterN
+        End If
 
             '''''''''''''''''''''''''''''''''''
             'INDICES folder
@@ -1044,7 +1046,6 @@ Public Class Meta_Data
                 objWriterI = Nothing
                 My.Application.DoEvents()
             Next iSecCounterI
-        End If
 
         TextMain = ""
         TextSub = ""

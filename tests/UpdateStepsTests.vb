@@ -95,6 +95,20 @@ Public Class UpdateStepsTests
         Assert.Equal("SBIN" & vbCrLf, File.ReadAllText(Sys & "/mdsg/BANKS.csv"))
     End Sub
 
+    ' Without the equity list (404) Step1 lists it and goes on: MAPPING stays, the groups are unpacked.
+    <Fact>
+    Public Sub Step1GoesOnWithoutTheEquityList()
+        Prepare()
+        Step1()
+        File.Delete(FileEquityList)
+        File.Delete(Path.Combine(StubData, "www.nseindia.com", Base.Substring(24) & "EQUITY_L.csv"))
+        File.Delete(Sys & "/mdsg/BANKS.csv")
+        Step1()
+        Assert.Contains("EQUITY_L.csv", Forms.Meta_Data.lstListFilesNOTDownloaded.Items.Cast(Of String))
+        Assert.Equal({"ACC=ACC LIMITED", "INFY=INFOSYS LIMITED", "NEWCO=NEWCO LIMITED"}, Mapping())
+        Assert.True(File.Exists(Sys & "/mdsg/BANKS.csv"))
+    End Sub
+
     <Fact>
     Public Sub Step2BringsIndicesUpToDateAndLeavesTheMissingOne()
         Prepare()
@@ -202,6 +216,8 @@ Public Class UpdateStepsTests
         Assert.Equal(Today, Quotes("NIFTY", "ACC").Last.QDate)
         Assert.Equal(7, Quotes("A-Z\YZ", "TCS").Count)
         Assert.Equal(D(Today), Forms.frmMain.txtUpdatedUpto.Text.ToUpper)
+        AnswerMessageBoxes(Sub() Forms.frmUpdateSecurities.ShowDialog()) ' the same day again: no new CM day
+        Assert.Equal(Enumerable.Range(-10, 5).Concat({-1}).Select(Function(i) Today.AddDays(i)), Quotes("INDICES", "CNXIT").Select(Function(Q) Q.QDate))
         UpdateLastUpdationDateFile(D(Today.AddDays(-3)))
         ServeUrls("CSV")
         AnswerMessageBoxes(Sub() Forms.frmUpdateSecurities.ShowDialog())
