@@ -56,6 +56,7 @@ Public Class Form1
 
     'Button1.Click
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If CheckForInternetConnection() = False Then Exit Sub ' opens the web connection, which sets ServerDate
         Dim stfrday As String = "1"
         Dim stfrmon As String = "1"
         Dim stfryer As String = "2008"

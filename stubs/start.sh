@@ -3,7 +3,7 @@
 # Mono (under Xvfb when there is no display). Run as root. On first use it sets up what an installation
 # holds: a Meta-Data folder at $META_DATA_FOLDER (default /tmp/Meta-Data: empty MetaStock folders, and
 # the date file holding xxxxx, which the program reads as 19-Sep-2008), and the registry's data folder
-# and program version.
+# (ApplicationPath, and LastPath as the folder choice saves it) and program version.
 set -e
 cd "$(dirname "$0")/.."
 bash stubs/setup.sh "${1:-stubs/data}"
@@ -21,7 +21,7 @@ fi
 REG="${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/eldelin solutions/meta-data"
 if [ ! -f "$REG/values.xml" ]; then
   mkdir -p "$REG"
-  printf '<values>\n<value name="ApplicationPath"\ntype="string">%s</value>\n<value name="PROGVersion"\ntype="string">1.0.0</value>\n</values>\n' "$FOLDER" > "$REG/values.xml"
+  printf '<values>\n<value name="ApplicationPath"\ntype="string">%s</value>\n<value name="LastPath"\ntype="string">%s</value>\n<value name="PROGVersion"\ntype="string">1.0.0</value>\n</values>\n' "$FOLDER" "$FOLDER" > "$REG/values.xml"
 fi
 export META_DATA_WEBDB="${META_DATA_WEBDB:-$PWD/stubs/data/webdb.dat}"
 export META_DATA_SYSDIR="${META_DATA_SYSDIR:-$PWD/src/bin/Debug/net48}"

@@ -64,16 +64,18 @@ Public Class IndexEditorTests
         Editor.Close()
     End Sub
 
+    ' In a session that has opened no web connection yet, Button1 opens one and fetches up to the server's date.
     <Fact>
     Public Sub Button1PostsTheIndexToNseAndDownloadsItsCsv()
-        Serve("quotes", "CNX 100.csv", "2006-12-29,1,1,1,1,1" & vbLf & "2007-01-02,10,11,9,10.5,100" & vbLf & "2026-01-05,20,21,19,20.5,200" & vbLf & "2026-01-07,3,3,3,3,3" & vbLf)
+        NewWebDatabase()
+        Serve("quotes", "CNX 100.csv", "2006-12-29,1,1,1,1,1" & vbLf & "2007-01-02,10,11,9,10.5,100" & vbLf & "2026-01-05,20,21,19,20.5,200" & vbLf & Format(Now.Date.AddDays(1), "yyyy-MM-dd") & ",3,3,3,3,3" & vbLf)
         Dim Editor As Form1 = OpenEditor(NewIndices())
         Editor.ComboBox1.Text = "CNX 100"
-        ServerDate = #1/6/2026#
+        ServerDate = Nothing
         Dim MetaChart As String = InMetaChartFolder(AddressOf Editor.Button1.PerformClick)
         Editor.Close()
         Assert.Equal({"""Date"",""Open"",""High"",""Low"",""Close"",""Shares Traded""", "02-Jan-2007,10,11,9,10.5,100", "05-Jan-2026,20,21,19,20.5,200"},
-                     File.ReadAllLines(MetaChart & "/CNX 10001-01-2007-06-01-2026.csv"))
+                     File.ReadAllLines(MetaChart & "/CNX 10001-01-2007-" & Format(Now.Date, "dd-MM-yyyy") & ".csv"))
     End Sub
 
     ' The sample program is fetched to D:\Meta-Chart; Mono finds no file by that relative "\" name
