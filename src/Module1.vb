@@ -1459,6 +1459,7 @@ L1:
         EQSym = ""
         EQName = ""
         EQSeries = ""
+        If Not My.Computer.FileSystem.FileExists(FileEquityList) Then Return NSESecName
 
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(FileEquityList)
             MyReader.TextFieldType = FieldType.Delimited

@@ -20,10 +20,20 @@ Public Class OnlineUpdateTests
         Return New Portfolio(Folder, True)
     End Function
 
+    ' Reads under the locks that Metafile.Save takes, so a worker's write is never read half done.
     Private Shared Function StoredQuotes(ByVal P As Portfolio, ByVal Sym As String) As Metafile
-        Dim M As Metafile = New Portfolio(P.Path, True).Security(Sym)
-        M.LoadQuotes()
-        Return M
+        Using Masters As New Threading.Mutex(False, "Masters"), DataFile As New Threading.Mutex(False, "Data File " & Sym)
+            Masters.WaitOne()
+            DataFile.WaitOne()
+            Try
+                Dim M As Metafile = New Portfolio(P.Path, True).Security(Sym)
+                M.LoadQuotes()
+                Return M
+            Finally
+                DataFile.ReleaseMutex()
+                Masters.ReleaseMutex()
+            End Try
+        End Using
     End Function
 
     Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))

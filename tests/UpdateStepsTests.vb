@@ -95,9 +95,10 @@ Public Class UpdateStepsTests
         Assert.Equal("SBIN" & vbCrLf, File.ReadAllText(Sys & "/mdsg/BANKS.csv"))
     End Sub
 
-    ' Without the equity list (404) Step1 lists it and goes on: MAPPING stays, the groups are unpacked.
+    ' Without the equity list (404) Step1 lists it and goes on: MAPPING stays, the groups are unpacked;
+    ' Step6 then skips the new listing NEWCO and applies the day to the others.
     <Fact>
-    Public Sub Step1GoesOnWithoutTheEquityList()
+    Public Sub Step1AndStep6GoOnWithoutTheEquityList()
         Prepare()
         Step1()
         File.Delete(FileEquityList)
@@ -107,6 +108,11 @@ Public Class UpdateStepsTests
         Assert.Contains("EQUITY_L.csv", Forms.Meta_Data.lstListFilesNOTDownloaded.Items.Cast(Of String))
         Assert.Equal({"ACC=ACC LIMITED", "INFY=INFOSYS LIMITED", "NEWCO=NEWCO LIMITED"}, Mapping())
         Assert.True(File.Exists(Sys & "/mdsg/BANKS.csv"))
+        Step3()
+        Step6()
+        Assert.Equal(Today, Quotes("A-Z\ABC", "ACC").Last.QDate)
+        Assert.Equal("", FindSecuritySymbol("NEWCO"))
+        Assert.Equal(Today, CDate(GetLastUpdationDateFromDATfile(Root)))
     End Sub
 
     <Fact>
