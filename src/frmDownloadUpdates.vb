@@ -70,7 +70,7 @@ Public Class frmDownloadUpdates
 
             My.Application.DoEvents()
 
-            If DNLD.DownloadFile(Module1.MetaDataDatabase, "http:\\www.updates-server.example\download\Meta-Data_DB_EOD.exe", True, 100000, x, sBuf1, sBuf2) Then
+            If DNLD.DownloadFile(Module1.MetaDataDatabase, "https:\\www.updates-server.example\download\Meta-Data_DB_EOD.exe", True, 100000, x, sBuf1, sBuf2) Then
                 My.Application.DoEvents()
 
                 Module1.MetaDataUpdatesDownloadComplete = True
@@ -86,7 +86,7 @@ Public Class frmDownloadUpdates
 
             Module1.MetaDataDatabase = My.Computer.FileSystem.SpecialDirectories.Desktop & "\Meta-Data_Setup.exe"
 
-            If DNLD.DownloadFile(Module1.MetaDataUpdates, "http:\\www.updates-server.example\download\Meta-Data_Setup.exe", True, 100000, x, sBuf2, sBuf1) Then
+            If DNLD.DownloadFile(Module1.MetaDataUpdates, "https:\\www.updates-server.example\download\Meta-Data_Setup.exe", True, 100000, x, sBuf2, sBuf1) Then
                 My.Application.DoEvents()
 
                 Module1.MetaDataUpdatesDownloadComplete = True

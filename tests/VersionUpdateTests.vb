@@ -55,13 +55,38 @@ Public Class VersionUpdateTests
         Assert.Contains(">3.2<", File.ReadAllText(Registry & "/LocalMachine/software/eldelin solutions/meta-data/values.xml"))
     End Sub
 
+    ' Shows the downloader; True when its download came over https, the server's certificate checked.
+    Private Shared Function ShownOverHttps(ByVal Downloader As frmDownloadUpdates) As Boolean
+        Dim Checked As Boolean = False
+        Net.ServicePointManager.ServerCertificateValidationCallback = Function(Sender, Certificate, Chain, Errors)
+                                                                           Checked = True
+                                                                           Return Errors = Net.Security.SslPolicyErrors.None
+                                                                       End Function
+        Try
+            Downloader.ShowDialog()
+        Finally
+            Net.ServicePointManager.ServerCertificateValidationCallback = Nothing
+        End Try
+        Return Checked
+    End Function
+
+    <Fact>
+    Public Sub UpdatesAreDownloadedOverHttps()
+        Serve("www.updates-server.example", "download/Meta-Data_Setup.exe", New String("S"c, 60000))
+        DownloadingDatabaseFromServer = False
+        MetaDataUpdates = NewFolder() & "\update"
+        Assert.True(ShownOverHttps(New frmDownloadUpdates))
+        Assert.True(MetaDataUpdatesDownloadComplete)
+        Assert.Equal(60000, New FileInfo(MetaDataUpdates).Length)
+    End Sub
+
     <Fact>
     Public Sub DatabaseIsDownloadedWithProgress()
         Serve("www.updates-server.example", "download/Meta-Data_DB_EOD.exe", New String("D"c, 50000))
         DownloadingDatabaseFromServer = True
         MetaDataDatabase = NewFolder() & "\Meta-Data_Setup.exe"
         Dim Downloader As New frmDownloadUpdates
-        Downloader.ShowDialog()
+        Assert.True(ShownOverHttps(Downloader))
         DownloadingDatabaseFromServer = False
         Assert.True(MetaDataUpdatesDownloadComplete)
         Assert.Equal(50000, New FileInfo(MetaDataDatabase).Length)
