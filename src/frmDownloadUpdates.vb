@@ -56,7 +56,7 @@ Public Class frmDownloadUpdates
     End Sub
 
     Private Sub DNLDProgress(ByVal lngMin As Long, ByVal lngMax As Long, ByVal lngValue As Long, ByVal lngBytesLeft As Long, ByVal dblBytesPerSecond As Double, ByVal dblSecondsLeft As Double) Handles DNLD.DownloadProgress
-        DNLDPercent = (((CInt(lngMax / 10000) - CInt(lngBytesLeft / 10000)) * 100) / CInt(lngMax / 10000))
+        If lngMax > 0 Then DNLDPercent = ((lngMax - lngBytesLeft) * 100) / lngMax
     End Sub
 
     Private Sub ThreadProcDatabaseDownload()
