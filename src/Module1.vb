@@ -2592,7 +2592,7 @@ L0:
 
                     Dim NDT As Date
                     Dim FROMDATE As String
-                    NDT = Convert.ToDateTime(CSVPb)
+                    NDT = Convert.ToDateTime(CSVDate)
                     Dim y1 As String = CStr(NDT.Year)
                     Dim m1 As String = NDT.Month.ToString.PadLeft(2, "0")
                     FROMDATE = y1 & m1 & NDT.Day.ToString.PadLeft(2, "0")

@@ -153,6 +153,19 @@ Public Class UpdateStepsTests
         Assert.Equal(Today.AddDays(-1), Quotes("INDICES", "CNXIT").Last.QDate)
     End Sub
 
+    ' NSE's index history file: Index Name, Index Date, Open, High, Low, Close, Points Change, Change(%),
+    ' Volume, Turnover, P/E, P/B, Div Yield.
+    <Fact>
+    Public Sub IndexHistoryFileAddsEachRowOnItsDate()
+        AddSecurity(Root & "\NSE\INDICES", "CNXIT", "CNX IT", Today.AddDays(-10), 5)
+        Dim Csv As String = NewFolder() & "\ind_close_all.csv"
+        File.WriteAllText(Csv, "Index Name,Index Date,Open Index Value,High Index Value,Low Index Value,Closing Index Value,Points Change,Change(%),Volume,Turnover (Rs. Cr.),P/E,P/B,Div Yield" & vbCrLf &
+                          "CNX IT," & Format(Today.AddDays(-1), "dd-MM-yyyy") & ",500,510,490,505,5,1.0,7000,12.5,20.5,3.25,1.5" & vbCrLf)
+        UpdateMSFilesWithDownloadedNSEINDICESData(Csv, False)
+        Assert.Equal(Today.AddDays(-1), Quotes("INDICES", "CNXIT").Last.QDate)
+        Assert.Equal(505.0!, Quotes("INDICES", "CNXIT").Last.QClose)
+    End Sub
+
     <Fact>
     Public Sub Step3DownloadsOneCMFilePerDayAndListsTheMissingDay()
         Prepare()
