@@ -548,7 +548,8 @@ Again:
                 Dim Dec3DES As New Simple3Des("<encryption-key>")
 
                 If ENStr = "xxxxx" Then
-                    UpdateLastUpdationDateFile("19-Sep-2008")
+                    MyReader.Close()
+                    UpdateLastUpdationDateFile("19-Sep-2008", PTH)
                     GoTo Again
 
                 End If
@@ -1951,7 +1952,7 @@ Last:
         inetINDICESUpdated = True
 
     End Sub
-    Public Sub UpdateLastUpdationDateFile(ByVal DT As String)
+    Public Sub UpdateLastUpdationDateFile(ByVal DT As String, Optional ByVal PTH As String = "")
 
         Dim DtLastUpdated As Date
         Dim EncLastDateUpdated As String
@@ -1963,6 +1964,7 @@ Last:
         Else
             FILPth = vMDFolderPath
         End If
+        If PTH <> "" Then FILPth = PTH
         FPth = (FILPth & "\Meta-Data® - © ELDELIN Solutions Private Limited")
 
         Dim Enc3DES As New Simple3Des("<encryption-key>")

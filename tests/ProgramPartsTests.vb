@@ -16,6 +16,14 @@ Public Class ProgramPartsTests
         File.WriteAllText(Root & DateFileName, "xxxxx")
         Assert.Equal("19-Sep-2008", GetLastUpdationDateFromDATfile(Root))
         Assert.NotEqual("xxxxx", File.ReadAllText(Root & DateFileName).Trim())
+
+        ' So is the file of a folder other than the program's, and that one alone.
+        Dim Other As String = NewDataTree(#12/11/2026#)
+        File.WriteAllText(Root & DateFileName, "xxxxx")
+        Dim Read As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Run(Function() GetLastUpdationDateFromDATfile(Root))
+        Assert.True(Read.Wait(30000))
+        Assert.Equal("19-Sep-2008", Read.Result)
+        Assert.Equal("11-Dec-2026", GetLastUpdationDateFromDATfile(Other))
     End Sub
 
     <Fact>
