@@ -1289,9 +1289,9 @@ L1:
             If My.Computer.FileSystem.FileExists(MetaDataPath & "Meta-Data® - © ELDELIN Solutions Private Limited") = True Then
                 My.Computer.FileSystem.DeleteFile(MetaDataPath & "Meta-Data® - © ELDELIN Solutions Private Limited")
             End If
-            My.Computer.FileSystem.RenameFile(MetaDataPath & "Meta-Data® - © ELDELIN Securities", "Meta-Data® - © ELDELIN Solutions Private Limited")
-            My.Computer.FileSystem.RenameFile(MetaDataPath & "Meta-Data™ - © ELDELIN Securities", "Meta-Data® - © ELDELIN Solutions Private Limited")
-            My.Computer.FileSystem.RenameFile(MetaDataPath & "Meta-Data™ - © ELDELIN Solutions Private Limited", "Meta-Data® - © ELDELIN Solutions Private Limited")
+            If My.Computer.FileSystem.FileExists(MetaDataPath & "Meta-Data® - © ELDELIN Securities") = True Then My.Computer.FileSystem.RenameFile(MetaDataPath & "Meta-Data® - © ELDELIN Securities", "Meta-Data® - © ELDELIN Solutions Private Limited")
+            My.Computer.FileSystem.MoveFile(MetaDataPath & "Meta-Data™ - © ELDELIN Securities", MetaDataPath & "Meta-Data® - © ELDELIN Solutions Private Limited", True)
+            If My.Computer.FileSystem.FileExists(MetaDataPath & "Meta-Data™ - © ELDELIN Solutions Private Limited") = True Then My.Computer.FileSystem.MoveFile(MetaDataPath & "Meta-Data™ - © ELDELIN Solutions Private Limited", MetaDataPath & "Meta-Data® - © ELDELIN Solutions Private Limited", True)
         End If
 
         If My.Computer.FileSystem.FileExists(MetaDataPath & "Meta-Data™ - © ELDELIN Solutions Private Limited") = True Then

@@ -26,6 +26,16 @@ Public Class ProgramPartsTests
         Assert.Equal("11-Dec-2026", GetLastUpdationDateFromDATfile(Other))
     End Sub
 
+    ' A folder of an older version holds the date file under an old name: it is taken under the new one.
+    <Fact>
+    Public Sub DateFileOfAnOldNameIsTakenOver()
+        Dim Root As String = NewDataTree(#12/11/2026#)
+        File.Move(Root & DateFileName, Root & "\Meta-Data™ - © ELDELIN Securities")
+        Assert.True(MetaDataFolderStructure(Root & "\"))
+        Assert.Equal("11-Dec-2026", GetLastUpdationDateFromDATfile(Root))
+        Assert.False(File.Exists(Root & "\Meta-Data™ - © ELDELIN Securities"))
+    End Sub
+
     <Fact>
     Public Sub FindSecuritySymbolFindsTheFolderInEachSymbolForm()
         Dim Root As String = NewDataTree(#12/11/2026#)
