@@ -146,9 +146,11 @@ Public Class Meta_Data
 
         'Download the zipped history files
         ManHistFilesPath = My.Computer.FileSystem.SpecialDirectories.Temp & "\mdsg.dat"
-        ' The result is not checked here. ZipFile.Read on the next line expects a file at
-        ' ManHistFilesPath.
-        Call DownloadFileFromWeb("https://downloads.example/download/mdsg/mdsg.zip", ManHistFilesPath, False)
+        ' A failed download is listed like the files above, and there is then no archive to read.
+        If DownloadFileFromWeb("https://downloads.example/download/mdsg/mdsg.zip", ManHistFilesPath, False) = False Then
+            lstListFilesNOTDownloaded.Items.Add("mdsg.dat")
+            GoTo HistFilesDone
+        End If
         Dim zip As ZipFile = ZipFile.Read(ManHistFilesPath)
 
         ' Existing history files in the mdsg folder are replaced without a prompt.
@@ -157,6 +159,7 @@ Public Class Meta_Data
 
         zip = Nothing
 
+HistFilesDone:
         TextCenter = "Done..."
         Sleep(1000)
         TextCenter = ""

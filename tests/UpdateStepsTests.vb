@@ -115,6 +115,16 @@ Public Class UpdateStepsTests
         Assert.Equal(Today, CDate(GetLastUpdationDateFromDATfile(Root)))
     End Sub
 
+    ' Without the groups archive (404, and none left from an earlier run) Step1 lists it and goes on.
+    <Fact>
+    Public Sub Step1ListsTheMissingGroupsArchiveAndGoesOn()
+        Prepare()
+        File.Delete(Path.Combine(StubData, "downloads.example", "download/mdsg/mdsg.zip"))
+        File.Delete(FileIO.SpecialDirectories.Temp & "\mdsg.dat")
+        Step1()
+        Assert.Contains("mdsg.dat", Forms.Meta_Data.lstListFilesNOTDownloaded.Items.Cast(Of String))
+    End Sub
+
     <Fact>
     Public Sub Step2BringsIndicesUpToDateAndLeavesTheMissingOne()
         Prepare()
