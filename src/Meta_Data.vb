@@ -785,7 +785,7 @@ HistFilesDone:
             '''''''''''''''''''''''''''''''''''
             'A-Z folders
             '''''''''''''''''''''''''''''''''''
-            For iCounter = 0 To My.Computer.FileSystem.GetDirectories(MetaDataPath & "\NSE\A-Z").Count - 1
+            For iCounter = 0 To My.Computer.FileSystem.GetDirectories(If(CalledFromFrmMain = False, MetaDataPath, vMDFolderPath) & "\NSE\A-Z").Count - 1
                 If CalledFromFrmMain = False Then
                     sMDFolderPath = MetaDataPath
                 Else
@@ -795,7 +795,7 @@ HistFilesDone:
                 objDirReader = New METALIBLib.MLReader
                 objDirReader.OpenDirectory(sDirPath)
                 ' Folders that METALIB does not recognise are skipped.
-                If objDirReader.IsMetastockDirectory(My.Computer.FileSystem.GetDirectories(MetaDataPath & "\NSE\A-Z")(iCounter)) = False Then
+                If objDirReader.IsMetastockDirectory(sDirPath) = False Then
                     Continue For
                 End If
                 objDirReader.CloseDirectory()

@@ -233,6 +233,23 @@ Public Class UpdateStepsTests
         Assert.Equal(D(Today), LSTUpdationDT.ToUpper)
     End Sub
 
+    ' Run from the main form on the folder vMDFolderPath while MetaDataPath names another one (its A-Z
+    ' empty), Step6 tidies every A-Z folder of the folder it updates: the empty DEADCO goes.
+    <Fact>
+    Public Sub Step6FromTheMainFormTidiesTheFolderItUpdates()
+        Prepare()
+        AddSecurity(Root & "\NSE\A-Z\DEF", "DEADCO", "DEAD CO", Today, 0)
+        Dim Other As String = NewDataTree(Today.AddDays(-3))
+        vMDFolderPath = Root
+        CalledFromFrmMain = True
+        For Each Folder As String In Directory.GetDirectories(Other & "/NSE/A-Z")
+            Directory.Delete(Folder, True)
+        Next
+        File.WriteAllText(TMPPath & "\NSE" & D(Today).Replace("-", ""), "SYMBOL,SERIES,OPEN,HIGH,LOW,CLOSE,LAST,PREVCLOSE,TOTTRDQTY,TOTTRDVAL,TIMESTAMP" & vbCrLf)
+        Step6()
+        Assert.Equal(-1, New Portfolio(Root & "\NSE\A-Z\DEF", True).FindSecurityBySymbol("DEADCO"))
+    End Sub
+
     <Fact>
     Public Sub DownloadDataFromWebRunsEveryStepThroughFrmUpdateSecuritiesEachTime()
         Prepare()
