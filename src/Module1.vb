@@ -268,7 +268,7 @@ L0:
         If Mid(PrevName.ToUpper(), 1, 1) <> Mid(NewName.ToUpper(), 1, 1) Then
             Call SecurityMovement(SecSym, PrevName, NewName)
         End If
-        Exit Function
+        Return True
 L0:
         Return False
     End Function
@@ -665,7 +665,7 @@ Again:
                         FoundSymbolFromSecPath = True
                     ElseIf RetWR.bSymbolExists(CSVSymbol.ToUpper().PadRight(14)) = True Then
                         SecSymg = CSVSymbol.ToUpper().PadRight(14)
-
+                        FoundSymbolFromSecPath = True
                     End If
                     If FoundSymbolFromSecPath = True Then
                         FoundSymbol = SecPath
@@ -1744,6 +1744,7 @@ Last:
                 End Try
             End While
         End Using
+        ConMapDB.Close()
     End Sub
     Public Function DownloadFileFromWebMethod2(ByVal FromURL As String, ByVal PathAndFileName As String, Optional ByVal IsSunday As Boolean = False) As Boolean
         Dim RetTimes As Integer = 1
@@ -1760,7 +1761,7 @@ Last:
 
             While My.Computer.FileSystem.FileExists(NameForCSVFile) = False
                 Application.DoEvents()
-                If DateDiff(DateInterval.Second, STTM, Now) = 15 Then
+                If DateDiff(DateInterval.Second, STTM, Now) >= 15 Then
                     Exit While
                 End If
             End While
