@@ -157,6 +157,7 @@ Public Class Meta_Data
         ExtractEntriesInto(zip, strSys.ToString & "\mdsg\", _
                 ExtractExistingFileAction.OverwriteSilently)
 
+        zip.Dispose()
         zip = Nothing
 
 HistFilesDone:
@@ -611,6 +612,7 @@ HistFilesDone:
                     ' TMPPath.
                     ExtractEntriesInto(zip, TMPPath & "\", zip.ExtractExistingFile)
 
+                    zip.Dispose()
                     zip = Nothing
 
                     My.Application.DoEvents()
@@ -618,10 +620,10 @@ HistFilesDone:
                     ' name that Button8 looks for.
                     My.Computer.FileSystem.RenameFile(TMPPath & "\" & DownloadFileName, DownloadFilePath)
                     My.Application.DoEvents()
-                    ' From here until the method ends, errors in any later statement or iteration
-                    ' are passed over without a message.
+                    ' A failed delete of the zip is passed over without a message.
                     On Error Resume Next
                     My.Computer.FileSystem.DeleteFile(DownloadZipFilePath & ".zip")
+                    On Error GoTo 0
                     My.Application.DoEvents()
                 End If
             Else
@@ -724,12 +726,11 @@ HistFilesDone:
             'Current Last updated date + daywise count
             dtDateToCheck = DateAdd(DateInterval.Day, iCounter, dtLastUpdateDate)
 
-            'Create File Name, as used by NSE. (i.e. '/TMP/cm' + ddMONyyyy + 'bhav.csv' (default) )
-            sCMMapCheckStr = TMPPath & "\cm" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
+            'Create File Name, as Button7 saves it. (i.e. '/TMP/NSE' + ddMONyyyy (default) )
+            sCMMapCheckStr = TMPPath & "\NSE" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
                         Mid(MonthName(dtDateToCheck.Month, False).ToUpper, 1, 3) & _
-                        dtDateToCheck.Year & _
-                        "bhav.csv"
-            ' After this loop, dtNowDate is the latest day with a cm...bhav.csv in TMPPath. If
+                        dtDateToCheck.Year
+            ' After this loop, dtNowDate is the latest day with a NSEddMONyyyy file in TMPPath. If
             ' there is none, it stays today.
             If My.Computer.FileSystem.FileExists(sCMMapCheckStr) Then
                 dtNowDate = dtDateToCheck
@@ -796,6 +797,7 @@ HistFilesDone:
                 objDirReader.OpenDirectory(sDirPath)
                 ' Folders that METALIB does not recognise are skipped.
                 If objDirReader.IsMetastockDirectory(sDirPath) = False Then
+                    objDirReader.CloseDirectory()
                     Continue For
                 End If
                 objDirReader.CloseDirectory()
@@ -854,6 +856,7 @@ HistFilesDone:
                     End If
                     rsMapping.Close()
                     rsMapping = Nothing
+                    objConnection.Close()
                     My.Application.DoEvents()
                     ' Each step closes and reopens the security, so Sort, SortEx, the date write
                     ' and each delete act on a freshly opened security.
@@ -946,6 +949,7 @@ HistFilesDone:
                 End If
                 rsMappingN.Close()
                 rsMappingN = Nothing
+                objConnection.Close()
                 My.Application.DoEvents()
                 objWriterN.OpenSecurityBySymbol(sSymbolN)
                 objWriterN.Sort()
