@@ -298,11 +298,11 @@ Module Functions
 
         Dim bval As Integer
         If mfr.autorun = True Then
-            bval = 1
+            bval = Asc("*")
         Else
             bval = 0
         End If
-        bytes(mfd.CT_V2_8_FLAG) = Convert.ToByte(bval) 'byte 34  console flag
+        bytes(mfd.CT_V2_8_FLAG) = If(mfr.v28, 89, 0) 'byte 24  "Y" for a v2.8 record
 
         Array.Copy(DatetoMBF(mfr.firstDate), 0, bytes, mfd.FIRST_DATE_0, 4) 'start date
         Array.Copy(DatetoMBF(mfr.lastDate), 0, bytes, mfd.LAST_DATE_0, 4) 'update date
@@ -314,7 +314,7 @@ Module Functions
         Array.Copy(Pad(StringtoByteArray(mfr.symbol), mfd.SYMBOL_LEN), 0, bytes, mfd.SYMBOL_0, mfd.SYMBOL_LEN) 'symbol padded
         bytes(mfd.RESERVED3) = 0
 
-        bytes(mfd.FLAG) = 0 'flag set to &h00
+        bytes(mfd.FLAG) = Convert.ToByte(bval) 'byte 51  "*" for autorun
         bytes(mfd.RESERVED4) = 0
         Return bytes
 

@@ -39,7 +39,7 @@ Friend Class MasterFileRecord
 		timeFrame = Chr(data(index + d.TIME_FRAME)) ' will give c or d or w appropriately
 		idaTime = data(index + d.IDA_TIME_0)
 		symbol = readString(data, index + d.SYMBOL_0, d.SYMBOL_LEN)
-		If data(index + d.CT_V2_8_FLAG) = Asc("*") Then autorun = True Else autorun = False
+		If data(index + d.FLAG) = Asc("*") Then autorun = True Else autorun = False
 		Exit Function
 ErrorHandler:
 	End Function

@@ -284,10 +284,10 @@ Option Compare Text
     End Sub
 
     Sub Delete(ByVal symbol As String)
-        ' If no symbol contains the text, index -1 makes Security throw before anything is
+        ' If no security has this symbol, index -1 makes Security throw before anything is
         ' removed.
-        Security(FindSecurityBySymbol(symbol)).Delete()
-        Stocks.RemoveAt(FindSecurityBySymbol(symbol))
+        Security(Stocks.IndexOf(Security(symbol))).Delete()
+        Stocks.RemoveAt(Stocks.IndexOf(Security(symbol)))
     End Sub
 
     ''' <summary>

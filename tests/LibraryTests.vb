@@ -19,25 +19,34 @@ Public Class LibraryTests
         Return New Portfolio(Folder, True)
     End Function
 
+    ' ABB is marked autorun in MASTER ("*" in the record's flag byte, 51).
     <Fact>
     Public Sub PortfolioCreatesListsFindsDeletesAndSavesElsewhere()
         Dim Folder As String = NewFolder()
         Dim P As New Portfolio(Folder, False)
+        P.NewSecurity("TCSL", "TCS LOGISTICS", #1/1/2026#)
         P.NewSecurity("ABB", "ABB LTD", #1/1/2026#)
         P.NewSecurity("TCS", "TATA CONSULTANCY", #1/1/2026#)
         P.NewSecurity("INFY", "INFOSYS", #1/1/2026#)
+        Using Master As New FileStream(Folder & "MASTER", FileMode.Open)
+            Master.Position = 2 * 53 + 51
+            Master.WriteByte(Asc("*"))
+        End Using
         Dim Reopened As New Portfolio(Folder, True)
-        Assert.Equal(3, Reopened.SecurityCount)
-        Assert.Equal("TATA CONSULTANCY", Reopened.Security(Reopened.FindSecurityBySymbol("TCS")).GetName.Trim())
+        Assert.Equal(4, Reopened.SecurityCount)
+        Assert.Equal("ABB LTD", Reopened.Security(Reopened.FindSecurityBySymbol("ABB")).GetName.Trim())
         Assert.Equal("INFY", Reopened.Security(Reopened.FindSecurityByName("INFOSYS")).GetSymbol.Trim())
         Assert.Equal(-1, Reopened.FindSecurityBySymbol("WIPRO"))
+        Assert.True(Reopened.Security("ABB").AutoRun)
+        Assert.False(Reopened.Security("INFY").AutoRun)
         Reopened.Delete("TCS")
         Dim Other As String = NewFolder()
         Reopened.Save(Other, True)
         Dim Copy As New Portfolio(Other, True)
-        Assert.Equal(2, Copy.SecurityCount)
-        Assert.Equal(-1, Copy.FindSecurityBySymbol("TCS"))
-        Assert.NotEqual(-1, Copy.FindSecurityBySymbol("ABB"))
+        Assert.Equal(3, Copy.SecurityCount)
+        Assert.Null(Copy.Security("TCS"))
+        Assert.NotNull(Copy.Security("TCSL"))
+        Assert.True(Copy.Security("ABB").AutoRun) ' kept when the MASTER records are written anew
     End Sub
 
     ' MASTER and EMASTER hold 255 securities (names of 17 characters whole in EMASTER); the rest go into XMASTER.
