@@ -20,7 +20,7 @@ Option Compare Text
     ''' </summary>
     Private SecUpd() As String = New String(MaxThreads) {}  'securities in the process of updating, "" if none
     ''' <summary>
-    ''' A Thread can be started only once, so Update replaces this on every call.
+    ''' A Thread can be started only once, so Update replaces this unless an update is running.
     ''' </summary>
     Private UThread As New Threading.Thread(AddressOf UpdateThreaded) 'update thread, used if we have threading
 
@@ -351,9 +351,8 @@ Option Compare Text
     End Function
 
     Function Update(Optional ByVal UseThreading As Boolean = True) As Long
-        ' This happens before the running check, so the thread is replaced even when the call is
-        ' refused.
-        UThread = New Threading.Thread(AddressOf UpdateThreaded) 'prepare the thread
+        ' A running update keeps its thread, so StopUpdate still reaches it.
+        If Not URunning Then UThread = New Threading.Thread(AddressOf UpdateThreaded) 'prepare the thread
         If UseThreading Then
             If URunning Then
                 Throw New InvalidOperationException("Update is allready in progress")

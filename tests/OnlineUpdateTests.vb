@@ -149,11 +149,13 @@ Public Class OnlineUpdateTests
             P.Update()
             WaitFor(Function() P.UpdatingSecurities.Contains(B))
             Threading.Thread.Sleep(300) ' B's worker started (aborted before its start, the update would wait for it forever)
+            Assert.Throws(Of InvalidOperationException)(Function() P.Update()) ' refused; StopUpdate still stops the running one
             P.StopUpdate()
             Hold.ReleaseMutex()
         End Using
         WaitFor(Function() StoredQuotes(P, B).CountQuotes = 8)
         Assert.Equal(1D, P.UpdatePercentage)
+        Threading.Thread.Sleep(2000) ' time enough for C's update, had the update gone on
         Assert.Equal(3, CInt(StoredQuotes(P, C).CountQuotes))
         Assert.Throws(Of Exception)(Sub() P.StopUpdate())
     End Sub
