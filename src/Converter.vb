@@ -23,7 +23,7 @@ Imports System.IO
         ' Quotes are loaded only if the caller had not loaded them. The Finally block unloads them
         ' again, even after a failure, so the caller's loaded state is kept.
         If Not alreadyLoaded Then Sec.LoadQuotes()
-        If Not Directory.Exists(Path.GetDirectoryName(Filename)) Then
+        If Path.GetDirectoryName(Filename) <> "" AndAlso Not Directory.Exists(Path.GetDirectoryName(Filename)) Then
             Directory.CreateDirectory(Path.GetDirectoryName(Filename))
         End If
         'now open our file write data, close file, set sec back to un-loaded
@@ -35,7 +35,7 @@ Imports System.IO
             'write a header record 
             sWriter.WriteLine("DATE" & Delimiter & "OPEN" & Delimiter & "HIGH" & Delimiter & "LOW" & Delimiter & "CLOSE" & Delimiter & "VOLUME" & Delimiter & "OPEN INTEREST")
 
-            For counter = 0 To Sec.QuoteData.Length - 1
+            For counter = 0 To If(Sec.QuoteData Is Nothing, 0, Sec.QuoteData.Length) - 1
 
                 sWriter.WriteLine(Sec.QuoteData(counter).QDate & Delimiter _
                                   & Sec.QuoteData(counter).QOpen & Delimiter _
@@ -47,11 +47,10 @@ Imports System.IO
             Next
 
         Catch
-
+            Throw
         Finally
 
-            ' Errors while writing are swallowed by the empty Catch. The writer and stream are
-            ' still closed here.
+            ' Errors while writing reach the caller. The writer and stream are still closed here.
             If sWriter IsNot Nothing Then sWriter.Close()
 
             If stream IsNot Nothing Then stream.Close()
@@ -100,6 +99,7 @@ Imports System.IO
             stream = New FileStream(Filename, FileMode.Open)
             sReader = New StreamReader(stream)
             data = sReader.ReadToEnd
+            If Not data.EndsWith(vbLf) Then data &= vbLf
             ' Carriage returns are removed before splitting on line feeds. The first line is the
             ' header, and the last piece is the empty text after the final newline.
             linearray = Split(Replace(data, Chr(13), "", 1, -1, CompareMethod.Binary), Chr(10), , CompareMethod.Text)
@@ -122,6 +122,7 @@ Imports System.IO
             Portfolio.Stocks.Add(security)
             Portfolio.SecCount += 1
         Catch ex As Exception
+            Throw
         Finally
             If sReader IsNot Nothing Then sReader.Close()
 
@@ -148,7 +149,7 @@ Imports System.IO
         Dim RootNode As XmlNode
         Try
 
-            If Not Directory.Exists(Path.GetDirectoryName(Filename)) Then
+            If Path.GetDirectoryName(Filename) <> "" AndAlso Not Directory.Exists(Path.GetDirectoryName(Filename)) Then
                 Directory.CreateDirectory(Path.GetDirectoryName(Filename))
             End If
 
@@ -224,7 +225,7 @@ Imports System.IO
             'write xmldocument to disk
             Doc.Save(Filename)
         Catch
-
+            Throw
         Finally
             If Not alreadyLoaded Then sec.UnloadQuotes()
         End Try
@@ -234,8 +235,7 @@ Imports System.IO
     ''' Imports a XML file into a new format, automatically adds the new security to the portfolio object and updates master to include the new instrument.
     ''' </summary>
     Public Sub XMLToMeta(ByVal Filename As String, ByVal Portfolio As Portfolio)
-        ' Unlike the other imports, this method has no Try block, so parse and file errors reach
-        ' the caller.
+        ' This method has no Try block, so parse and file errors reach the caller.
         Dim PortfolioPath As String = Portfolio.Path
         Dim xmlQuoteData() As Quote
         Dim newquotecount As Integer
@@ -308,7 +308,7 @@ Imports System.IO
             itemVolume = quote.Attributes("Volume")
             Volume = CSng(itemVolume.Value)
 
-            xmlQuoteData(newquotecount) = New Quote(CDate(strdate), CSng(Open), CSng(High), CSng(Low), CSng(Close), CSng(Interest), CSng(Volume))
+            xmlQuoteData(newquotecount) = New Quote(DateTime.ParseExact(strdate, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), CSng(Open), CSng(High), CSng(Low), CSng(Close), CSng(Interest), CSng(Volume))
             newquotecount += 1
         Next quote
 

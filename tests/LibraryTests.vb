@@ -110,13 +110,20 @@ Public Class LibraryTests
         File.WriteAllLines(Csv, Enumerable.Repeat("01/01/2020,1,1,1,1,1,0", 20)) ' an export replaces an older, longer file
         C.MetaToDelimited(Original, Csv, ","c)
         Assert.Equal(5, File.ReadAllLines(Csv).Length)
+        File.WriteAllText(Csv, File.ReadAllText(Csv).TrimEnd()) ' the last row without a line end
         C.MetaToXML(Original, Xml)
 
         ' The converter adds to a folder that already holds the MetaStock files.
         Dim FromCsv As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
         C.DelimitedToMeta("ITC", "ITC LTD", Csv, FromCsv, ","c)
         Dim FromXml As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
-        C.XMLToMeta(Xml, FromXml)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US") ' month first
+        Try
+            C.XMLToMeta(Xml, FromXml)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
 
         Original.LoadQuotes()
         For Each Converted As Metafile In {New Portfolio(FromCsv.Path, True).Security("ITC"), New Portfolio(FromXml.Path, True).Security("ITC")}
@@ -129,6 +136,29 @@ Public Class LibraryTests
                 Assert.Equal(Original.GetQuote(i).QVolume, Converted.GetQuote(i).QVolume)
             Next
         Next
+    End Sub
+
+    ' A bare file name is one in the current folder; a failed export or import is reported.
+    <Fact>
+    Public Sub ConverterExportsToABareFileNameAndReportsFailures()
+        Dim Source As Portfolio = MakeSecurity(NewFolder(), "ITC", "ITC LTD", 2)
+        Dim C As New Converter
+        Dim Here As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = NewFolder()
+        Try
+            C.MetaToDelimited(Source.Security("ITC"), "ITC.csv", ","c)
+            C.MetaToXML(Source.Security("ITC"), "ITC.xml")
+            Assert.Equal(3, File.ReadAllLines("ITC.csv").Length)
+            Assert.True(File.Exists("ITC.xml"))
+        Finally
+            Environment.CurrentDirectory = Here
+        End Try
+        Dim Taken As String = NewFolder().TrimEnd("\"c) ' a folder of the file's name
+        Assert.ThrowsAny(Of Exception)(Sub() C.MetaToDelimited(Source.Security("ITC"), Taken, ","c))
+        Assert.ThrowsAny(Of Exception)(Sub() C.MetaToXML(Source.Security("ITC"), Taken))
+        Dim Csv As String = NewFolder() & "BAD.csv"
+        File.WriteAllText(Csv, "DATE,OPEN,HIGH,LOW,CLOSE,VOLUME,OPEN INTEREST" & vbLf & "not a date,1,1,1,1,1,0" & vbLf)
+        Assert.ThrowsAny(Of Exception)(Sub() C.DelimitedToMeta("BAD", "BAD LTD", Csv, Source, ","c))
     End Sub
 
     <Fact>
