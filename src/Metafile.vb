@@ -578,9 +578,9 @@ Public Class Metafile
     ''' </summary>
     ''' <returns>The record number for this symbol</returns>
     Public Function RecordNumber() As Integer
-        ' A record number from a constructor or an earlier XMASTER lookup is reused without
-        ' rereading the file.
-        If RecNumber >= 0 Then Return RecNumber
+        ' A record number from a constructor is reused without rereading the file. An XMASTER
+        ' entry is always looked up again: deleting an earlier entry moves it.
+        If RecNumber >= 0 And Not IsX Then Return RecNumber
         Dim r As Integer = 0
         If IsX Then
             Dim xmf As Byte() = ReadFile(Path.GetDirectoryName(File) & "\XMASTER")
@@ -596,8 +596,7 @@ Public Class Metafile
                 r = r + 1
             Loop
             If found > -1 Then
-                ' Only the XMASTER path caches the result. A MASTER lookup rescans on every call
-                ' unless a constructor set RecNumber.
+                ' A MASTER lookup also rescans on every call unless a constructor set RecNumber.
                 RecNumber = found
                 Return found
             Else
@@ -780,7 +779,7 @@ Public Class Metafile
                 Else
                     Dim Fixdel As Integer = 0
                     If UBound > 0 Then
-                        If (QuoteData(QuoteData.Length - 2).QDate = qdata(qdata.Length - 1).QDate) Then Fixdel = -2
+                        If UBound > 1 AndAlso (QuoteData(QuoteData.Length - 2).QDate = qdata(qdata.Length - 1).QDate) Then Fixdel = -2
                         If (QuoteData(QuoteData.Length - 1).QDate = qdata(qdata.Length - 1).QDate) Then Fixdel = -1
                     End If
                     LastUpdQuoteCount = qdata.Length
@@ -815,14 +814,14 @@ Public Class Metafile
                         Throw New Exception("Service " & Service & " is not a valid service identifier")
                 End Select
                 If QuoteData Is Nothing Then UBound = 0 Else UBound = QuoteData.Length
-                If UBound = 0 Then
+                If UBound = 0 OrElse qdata Is Nothing Then
                     upd = False
                 ElseIf (QuoteData(QuoteData.Length - 1).QDate = qdata(0).QDate) And (QuoteData(QuoteData.Length - 1).QTime = qdata(0).QTime) Then
                     upd = True
                 Else
                     upd = False
                 End If
-                If qdata.Length = 1 And upd Then
+                If upd AndAlso qdata.Length = 1 Then
                 Else
                     If Not qdata Is Nothing AndAlso qdata.Length > 0 Then
                         If QuoteData Is Nothing Then
@@ -964,6 +963,7 @@ Public Class Metafile
                 End Try
             Else
                 Dim XDesc As New XMasterFileDescriptor
+                If rnumber < 0 Then Throw New Exception("Unable to save " & Symbol)
                 MasterLoc = (rnumber + 1) * XDesc.MASTER_RECORD_LENGTH + XDesc.LAST_DATE_0 + 1
                 If Not DataLoaded Then LoadQuotes()
                 Dim fixedDateFieldX(3) As Byte
@@ -1028,6 +1028,7 @@ Public Class Metafile
                     WriteTo(fixedDateField1, Path.GetDirectoryName(SaveTo), "EMASTER", EMasterLoc, False)
                     mlock.ReleaseMutex()
 
+                    If Not QuoteData Is Nothing Then
                     Dim bytes() As Byte = QuoteByteArray(QuoteData, RecCount, StoredFields)
                     Dim Rc() As Byte = {0, 0}
                     Rc(0) = CByte((QuoteData.Length + 1) And 255)
@@ -1037,12 +1038,14 @@ Public Class Metafile
                     WriteTo(Rc, Path.GetDirectoryName(SaveTo), Path.GetFileName(SaveTo), 3, False)
                     If QuoteData.Length > 0 Then WriteTo(bytes, Path.GetDirectoryName(SaveTo), Path.GetFileName(SaveTo), RecLen + 1, False)
                     mlock.ReleaseMutex()
+                    End If
                 Catch e As Exception
                     Debug.WriteLine(e.Message)
                     Throw New Exception("Unable to save " & Symbol, e)
                 End Try
             Else
                 Dim XDesc As New XMasterFileDescriptor
+                If rnumber < 0 Then Throw New Exception("Unable to save " & Symbol)
                 MasterLoc = (rnumber + 1) * XDesc.MASTER_RECORD_LENGTH + XDesc.LAST_DATE_0 + 1
                 If Not DataLoaded Then LoadQuotes()
                 Dim fixedDateField1(3) As Byte
@@ -1057,6 +1060,7 @@ Public Class Metafile
                 MasterLoc = (rnumber + 1) * XDesc.MASTER_RECORD_LENGTH + XDesc.LLAST_DATE_0 + 1
                 WriteTo(fixedDateField1, Path.GetDirectoryName(SaveTo), "XMASTER", MasterLoc, False)
                 xlock.ReleaseMutex()
+                If Not QuoteData Is Nothing Then
                 Dim barray() As Byte = QuoteByteArray(QuoteData, RecCount, StoredFields)
                 Dim Rc() As Byte = {0, 0}
                 Rc(0) = CByte((QuoteData.Length + 1) And 255)
@@ -1066,6 +1070,7 @@ Public Class Metafile
                 WriteTo(Rc, Path.GetDirectoryName(SaveTo), Path.GetFileName(SaveTo), 3, False)
                 WriteTo(barray, Path.GetDirectoryName(SaveTo), Path.GetFileName(SaveTo), RecLen + 1, False)
                 xlock.ReleaseMutex()
+                End If
             End If
         Else
             ' Only "D" and "I" time frames can be saved.

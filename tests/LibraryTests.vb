@@ -68,13 +68,20 @@ Public Class LibraryTests
             Assert.Equal(1, CInt(M.CountQuotes))
             Assert.Equal(CSng(i), M.GetQuote(#1/5/2026#).QClose)
         Next
+        Reopened.Security("X257").Save() ' its XMASTER entry is looked up before X256's deletion moves it
         Reopened.Delete("X256")
+        Reopened.Security("X257").AddQuote("06-Jan-2026", 258, 259, 256, 258, 0, 100)
+        Reopened.Security("X257").Save()
         Reopened.NewSecurity("Y1", "Y ONE", #1/1/2026#)
         Reopened.NewSecurity("Y2", "Y TWO", #1/1/2026#)
         Dim Final As New Portfolio(Folder, True)
         Assert.Equal(258, Enumerable.Range(0, 258).Select(Function(i) Final.Security(i).FileName).Distinct().Count())
         Final.Security("X257").LoadQuotes()
         Assert.Equal(257.0!, Final.Security("X257").GetQuote(#1/5/2026#).QClose)
+        Assert.Equal(#1/6/2026#, Final.Security("X257").LDate)
+        ' XMASTER keeps 14 characters of a symbol: one of 15 is not found again, and its save fails.
+        Assert.ThrowsAny(Of Exception)(Function() Final.NewSecurity("XLONGSYMBOL1234", "LONG SYMBOL", #1/1/2026#))
+        Assert.Equal(New Byte(149) {}.Skip(20), File.ReadAllBytes(Folder & "XMASTER").Take(150).Skip(20))
     End Sub
 
     <Fact>

@@ -64,15 +64,28 @@ Public Class OnlineUpdateTests
     End Sub
 
     <Fact>
+    Public Sub MetafileUpdateAddsTheMissingDaysAfterASingleQuote()
+        Dim Sym As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio()
+        Dim M As Metafile = AddSecurity(P.Path, Sym, Sym & " LTD", #1/7/2026#, 1)
+        Serve("quotes", Sym & ".csv", String.Join(vbLf, Enumerable.Range(0, 8).Select(Function(i) Format(#1/5/2026#.AddDays(i), "yyyy-MM-dd") & "," & (200 + i) & ",210,190,205,5000")))
+        Assert.Equal(5L, M.Update(DataProviders.Service.YahooEOD, False, False))
+        M.Save()
+        Assert.Equal(6, CInt(StoredQuotes(P, Sym).CountQuotes))
+    End Sub
+
+    <Fact>
     Public Sub MetafileUpdateAddsTheNewBarsFromYahooIntraday()
         Dim Sym As String = NewSymbol()
         Dim Bars As Func(Of Integer, String) = Function(n) String.Join(vbLf, Enumerable.Range(0, n).Select(Function(i) "2026-01-12 09:" & (15 + i) & "," & (10 + i) & ",12,9,11,100"))
-        Serve("quotes", Sym & ".intraday.csv", Bars(3))
         Dim M As Metafile = New Portfolio(NewFolder(), False).NewSecurity(Sym, "INTRADAY", #1/12/2026#)
         ' An intraday security: time, open, high and low stored (7 fields of 4 bytes).
         M.TimeFrame = "I"
         M.IDATime = 1
         M.StoredFields = New Fields(&HB8)
+        M.Save() ' no quotes yet
+        Assert.Equal(0L, M.Update(DataProviders.Service.YahooIntraday, False, False)) ' the service has no bars yet
+        Serve("quotes", Sym & ".intraday.csv", Bars(3))
         Assert.Equal(3L, M.Update(DataProviders.Service.YahooIntraday, False, False))
         Assert.Equal(3L, M.LastUpdateQuoteCount)
         M.Save()
