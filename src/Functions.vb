@@ -220,6 +220,8 @@ Module Functions
     Friend Function floattoMBF(ByRef sinput As Single) As Byte()
         Dim bytes(3) As Byte
 
+        ' Zero is four zero bytes, which readMicrosoftBASICfloat reads back as 0.
+        If sinput = 0 Then Return bytes
         Dim DateInt As Int32 = BitConverter.ToInt32(BitConverter.GetBytes(sinput), 0)
 
         ' Moves an IEEE single into the layout readMicrosoftBASICfloat reads. The exponent moves
@@ -471,6 +473,7 @@ Module Functions
         ' CreateNew throws IOException if the file exists.
         Dim fw As New IO.FileStream(path & filename, System.IO.FileMode.CreateNew)
         fw.Close()
+        Return True
     End Function
     ''' <summary>
     ''' Reads exactly length bytes from offset. The text ends at the first zero byte, and later
@@ -616,8 +619,7 @@ Module Functions
             Array.Copy(tempbytes, 0, y, (x * RecCount * 4) + bytecounter, 4)
             bytecounter = bytecounter + 4
             If StoredFields.FieldOpenInterest = True Then
-                ' floattoMBF turns 0.0 into exponent byte 2 rather than all zero bytes. A zero
-                ' interest is therefore written as four zero bytes, which readMicrosoftBASICfloat
+                ' A zero interest is written as four zero bytes, which readMicrosoftBASICfloat
                 ' reads back as 0.
                 If QuoteData(x).QInterest = 0.0 Then
                     Dim y2() As Byte = {&H0, &H0, &H0, &H0}
