@@ -220,6 +220,8 @@ Module Functions
     Friend Function floattoMBF(ByRef sinput As Single) As Byte()
         Dim bytes(3) As Byte
 
+        ' Zero is four zero bytes, which readMicrosoftBASICfloat reads back as 0.
+        If sinput = 0 Then Return bytes
         Dim DateInt As Int32 = BitConverter.ToInt32(BitConverter.GetBytes(sinput), 0)
 
         ' Moves an IEEE single into the layout readMicrosoftBASICfloat reads. The exponent moves
@@ -298,11 +300,11 @@ Module Functions
 
         Dim bval As Integer
         If mfr.autorun = True Then
-            bval = 1
+            bval = Asc("*")
         Else
             bval = 0
         End If
-        bytes(mfd.CT_V2_8_FLAG) = Convert.ToByte(bval) 'byte 34  console flag
+        bytes(mfd.CT_V2_8_FLAG) = If(mfr.v28, 89, 0) 'byte 24  "Y" for a v2.8 record
 
         Array.Copy(DatetoMBF(mfr.firstDate), 0, bytes, mfd.FIRST_DATE_0, 4) 'start date
         Array.Copy(DatetoMBF(mfr.lastDate), 0, bytes, mfd.LAST_DATE_0, 4) 'update date
@@ -314,7 +316,7 @@ Module Functions
         Array.Copy(Pad(StringtoByteArray(mfr.symbol), mfd.SYMBOL_LEN), 0, bytes, mfd.SYMBOL_0, mfd.SYMBOL_LEN) 'symbol padded
         bytes(mfd.RESERVED3) = 0
 
-        bytes(mfd.FLAG) = 0 'flag set to &h00
+        bytes(mfd.FLAG) = Convert.ToByte(bval) 'byte 51  "*" for autorun
         bytes(mfd.RESERVED4) = 0
         Return bytes
 
@@ -471,6 +473,7 @@ Module Functions
         ' CreateNew throws IOException if the file exists.
         Dim fw As New IO.FileStream(path & filename, System.IO.FileMode.CreateNew)
         fw.Close()
+        Return True
     End Function
     ''' <summary>
     ''' Reads exactly length bytes from offset. The text ends at the first zero byte, and later
@@ -616,8 +619,7 @@ Module Functions
             Array.Copy(tempbytes, 0, y, (x * RecCount * 4) + bytecounter, 4)
             bytecounter = bytecounter + 4
             If StoredFields.FieldOpenInterest = True Then
-                ' floattoMBF turns 0.0 into exponent byte 2 rather than all zero bytes. A zero
-                ' interest is therefore written as four zero bytes, which readMicrosoftBASICfloat
+                ' A zero interest is written as four zero bytes, which readMicrosoftBASICfloat
                 ' reads back as 0.
                 If QuoteData(x).QInterest = 0.0 Then
                     Dim y2() As Byte = {&H0, &H0, &H0, &H0}

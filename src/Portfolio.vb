@@ -20,7 +20,7 @@ Option Compare Text
     ''' </summary>
     Private SecUpd() As String = New String(MaxThreads) {}  'securities in the process of updating, "" if none
     ''' <summary>
-    ''' A Thread can be started only once, so Update replaces this on every call.
+    ''' A Thread can be started only once, so Update replaces this unless an update is running.
     ''' </summary>
     Private UThread As New Threading.Thread(AddressOf UpdateThreaded) 'update thread, used if we have threading
 
@@ -284,10 +284,10 @@ Option Compare Text
     End Sub
 
     Sub Delete(ByVal symbol As String)
-        ' If no symbol contains the text, index -1 makes Security throw before anything is
+        ' If no security has this symbol, index -1 makes Security throw before anything is
         ' removed.
-        Security(FindSecurityBySymbol(symbol)).Delete()
-        Stocks.RemoveAt(FindSecurityBySymbol(symbol))
+        Security(Stocks.IndexOf(Security(symbol))).Delete()
+        Stocks.RemoveAt(Stocks.IndexOf(Security(symbol)))
     End Sub
 
     ''' <summary>
@@ -351,9 +351,8 @@ Option Compare Text
     End Function
 
     Function Update(Optional ByVal UseThreading As Boolean = True) As Long
-        ' This happens before the running check, so the thread is replaced even when the call is
-        ' refused.
-        UThread = New Threading.Thread(AddressOf UpdateThreaded) 'prepare the thread
+        ' A running update keeps its thread, so StopUpdate still reaches it.
+        If Not URunning Then UThread = New Threading.Thread(AddressOf UpdateThreaded) 'prepare the thread
         If UseThreading Then
             If URunning Then
                 Throw New InvalidOperationException("Update is allready in progress")

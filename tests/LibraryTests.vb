@@ -19,25 +19,34 @@ Public Class LibraryTests
         Return New Portfolio(Folder, True)
     End Function
 
+    ' ABB is marked autorun in MASTER ("*" in the record's flag byte, 51).
     <Fact>
     Public Sub PortfolioCreatesListsFindsDeletesAndSavesElsewhere()
         Dim Folder As String = NewFolder()
         Dim P As New Portfolio(Folder, False)
+        P.NewSecurity("TCSL", "TCS LOGISTICS", #1/1/2026#)
         P.NewSecurity("ABB", "ABB LTD", #1/1/2026#)
         P.NewSecurity("TCS", "TATA CONSULTANCY", #1/1/2026#)
         P.NewSecurity("INFY", "INFOSYS", #1/1/2026#)
+        Using Master As New FileStream(Folder & "MASTER", FileMode.Open)
+            Master.Position = 2 * 53 + 51
+            Master.WriteByte(Asc("*"))
+        End Using
         Dim Reopened As New Portfolio(Folder, True)
-        Assert.Equal(3, Reopened.SecurityCount)
-        Assert.Equal("TATA CONSULTANCY", Reopened.Security(Reopened.FindSecurityBySymbol("TCS")).GetName.Trim())
+        Assert.Equal(4, Reopened.SecurityCount)
+        Assert.Equal("ABB LTD", Reopened.Security(Reopened.FindSecurityBySymbol("ABB")).GetName.Trim())
         Assert.Equal("INFY", Reopened.Security(Reopened.FindSecurityByName("INFOSYS")).GetSymbol.Trim())
         Assert.Equal(-1, Reopened.FindSecurityBySymbol("WIPRO"))
+        Assert.True(Reopened.Security("ABB").AutoRun)
+        Assert.False(Reopened.Security("INFY").AutoRun)
         Reopened.Delete("TCS")
         Dim Other As String = NewFolder()
         Reopened.Save(Other, True)
         Dim Copy As New Portfolio(Other, True)
-        Assert.Equal(2, Copy.SecurityCount)
-        Assert.Equal(-1, Copy.FindSecurityBySymbol("TCS"))
-        Assert.NotEqual(-1, Copy.FindSecurityBySymbol("ABB"))
+        Assert.Equal(3, Copy.SecurityCount)
+        Assert.Null(Copy.Security("TCS"))
+        Assert.NotNull(Copy.Security("TCSL"))
+        Assert.True(Copy.Security("ABB").AutoRun) ' kept when the MASTER records are written anew
     End Sub
 
     ' MASTER and EMASTER hold 255 securities (names of 17 characters whole in EMASTER); the rest go into XMASTER.
@@ -59,13 +68,20 @@ Public Class LibraryTests
             Assert.Equal(1, CInt(M.CountQuotes))
             Assert.Equal(CSng(i), M.GetQuote(#1/5/2026#).QClose)
         Next
+        Reopened.Security("X257").Save() ' its XMASTER entry is looked up before X256's deletion moves it
         Reopened.Delete("X256")
+        Reopened.Security("X257").AddQuote("06-Jan-2026", 258, 259, 256, 258, 0, 100)
+        Reopened.Security("X257").Save()
         Reopened.NewSecurity("Y1", "Y ONE", #1/1/2026#)
         Reopened.NewSecurity("Y2", "Y TWO", #1/1/2026#)
         Dim Final As New Portfolio(Folder, True)
         Assert.Equal(258, Enumerable.Range(0, 258).Select(Function(i) Final.Security(i).FileName).Distinct().Count())
         Final.Security("X257").LoadQuotes()
         Assert.Equal(257.0!, Final.Security("X257").GetQuote(#1/5/2026#).QClose)
+        Assert.Equal(#1/6/2026#, Final.Security("X257").LDate)
+        ' XMASTER keeps 14 characters of a symbol: one of 15 is not found again, and its save fails.
+        Assert.ThrowsAny(Of Exception)(Function() Final.NewSecurity("XLONGSYMBOL1234", "LONG SYMBOL", #1/1/2026#))
+        Assert.Equal(New Byte(149) {}.Skip(20), File.ReadAllBytes(Folder & "XMASTER").Take(150).Skip(20))
     End Sub
 
     <Fact>
@@ -101,13 +117,20 @@ Public Class LibraryTests
         File.WriteAllLines(Csv, Enumerable.Repeat("01/01/2020,1,1,1,1,1,0", 20)) ' an export replaces an older, longer file
         C.MetaToDelimited(Original, Csv, ","c)
         Assert.Equal(5, File.ReadAllLines(Csv).Length)
+        File.WriteAllText(Csv, File.ReadAllText(Csv).TrimEnd()) ' the last row without a line end
         C.MetaToXML(Original, Xml)
 
         ' The converter adds to a folder that already holds the MetaStock files.
         Dim FromCsv As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
         C.DelimitedToMeta("ITC", "ITC LTD", Csv, FromCsv, ","c)
         Dim FromXml As Portfolio = MakeSecurity(NewFolder(), "ACC", "ACC LTD", 1)
-        C.XMLToMeta(Xml, FromXml)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US") ' month first
+        Try
+            C.XMLToMeta(Xml, FromXml)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
 
         Original.LoadQuotes()
         For Each Converted As Metafile In {New Portfolio(FromCsv.Path, True).Security("ITC"), New Portfolio(FromXml.Path, True).Security("ITC")}
@@ -120,6 +143,29 @@ Public Class LibraryTests
                 Assert.Equal(Original.GetQuote(i).QVolume, Converted.GetQuote(i).QVolume)
             Next
         Next
+    End Sub
+
+    ' A bare file name is one in the current folder; a failed export or import is reported.
+    <Fact>
+    Public Sub ConverterExportsToABareFileNameAndReportsFailures()
+        Dim Source As Portfolio = MakeSecurity(NewFolder(), "ITC", "ITC LTD", 2)
+        Dim C As New Converter
+        Dim Here As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = NewFolder()
+        Try
+            C.MetaToDelimited(Source.Security("ITC"), "ITC.csv", ","c)
+            C.MetaToXML(Source.Security("ITC"), "ITC.xml")
+            Assert.Equal(3, File.ReadAllLines("ITC.csv").Length)
+            Assert.True(File.Exists("ITC.xml"))
+        Finally
+            Environment.CurrentDirectory = Here
+        End Try
+        Dim Taken As String = NewFolder().TrimEnd("\"c) ' a folder of the file's name
+        Assert.ThrowsAny(Of Exception)(Sub() C.MetaToDelimited(Source.Security("ITC"), Taken, ","c))
+        Assert.ThrowsAny(Of Exception)(Sub() C.MetaToXML(Source.Security("ITC"), Taken))
+        Dim Csv As String = NewFolder() & "BAD.csv"
+        File.WriteAllText(Csv, "DATE,OPEN,HIGH,LOW,CLOSE,VOLUME,OPEN INTEREST" & vbLf & "not a date,1,1,1,1,1,0" & vbLf)
+        Assert.ThrowsAny(Of Exception)(Sub() C.DelimitedToMeta("BAD", "BAD LTD", Csv, Source, ","c))
     End Sub
 
     <Fact>

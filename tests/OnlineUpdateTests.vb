@@ -64,15 +64,28 @@ Public Class OnlineUpdateTests
     End Sub
 
     <Fact>
+    Public Sub MetafileUpdateAddsTheMissingDaysAfterASingleQuote()
+        Dim Sym As String = NewSymbol()
+        Dim P As Portfolio = NewPortfolio()
+        Dim M As Metafile = AddSecurity(P.Path, Sym, Sym & " LTD", #1/7/2026#, 1)
+        Serve("quotes", Sym & ".csv", String.Join(vbLf, Enumerable.Range(0, 8).Select(Function(i) Format(#1/5/2026#.AddDays(i), "yyyy-MM-dd") & "," & (200 + i) & ",210,190,205,5000")))
+        Assert.Equal(5L, M.Update(DataProviders.Service.YahooEOD, False, False))
+        M.Save()
+        Assert.Equal(6, CInt(StoredQuotes(P, Sym).CountQuotes))
+    End Sub
+
+    <Fact>
     Public Sub MetafileUpdateAddsTheNewBarsFromYahooIntraday()
         Dim Sym As String = NewSymbol()
         Dim Bars As Func(Of Integer, String) = Function(n) String.Join(vbLf, Enumerable.Range(0, n).Select(Function(i) "2026-01-12 09:" & (15 + i) & "," & (10 + i) & ",12,9,11,100"))
-        Serve("quotes", Sym & ".intraday.csv", Bars(3))
         Dim M As Metafile = New Portfolio(NewFolder(), False).NewSecurity(Sym, "INTRADAY", #1/12/2026#)
         ' An intraday security: time, open, high and low stored (7 fields of 4 bytes).
         M.TimeFrame = "I"
         M.IDATime = 1
         M.StoredFields = New Fields(&HB8)
+        M.Save() ' no quotes yet
+        Assert.Equal(0L, M.Update(DataProviders.Service.YahooIntraday, False, False)) ' the service has no bars yet
+        Serve("quotes", Sym & ".intraday.csv", Bars(3))
         Assert.Equal(3L, M.Update(DataProviders.Service.YahooIntraday, False, False))
         Assert.Equal(3L, M.LastUpdateQuoteCount)
         M.Save()
@@ -149,11 +162,13 @@ Public Class OnlineUpdateTests
             P.Update()
             WaitFor(Function() P.UpdatingSecurities.Contains(B))
             Threading.Thread.Sleep(300) ' B's worker started (aborted before its start, the update would wait for it forever)
+            Assert.Throws(Of InvalidOperationException)(Function() P.Update()) ' refused; StopUpdate still stops the running one
             P.StopUpdate()
             Hold.ReleaseMutex()
         End Using
         WaitFor(Function() StoredQuotes(P, B).CountQuotes = 8)
         Assert.Equal(1D, P.UpdatePercentage)
+        Threading.Thread.Sleep(2000) ' time enough for C's update, had the update gone on
         Assert.Equal(3, CInt(StoredQuotes(P, C).CountQuotes))
         Assert.Throws(Of Exception)(Sub() P.StopUpdate())
     End Sub
