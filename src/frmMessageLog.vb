@@ -152,14 +152,14 @@ Public Class frmMessageLog
 
         If rsWinmdDat.EOF = False Then rsWinmdDat.MoveFirst()
         Do While rsWinmdDat.EOF = False
-            If rsWinmdDat.Fields("PictureName").Value() <> "" Then
+            If rsWinmdDat.Fields("PictureName").Value() & "" <> "" Then
                 If My.Computer.FileSystem.FileExists(rsWinmdDat.Fields("PictureName").Value()) Then
                     My.Computer.FileSystem.DeleteFile(rsWinmdDat.Fields("PictureName").Value())
                 End If
                 My.Application.DoEvents()
             End If
 
-            If rsWinmdDat.Fields("RTFName").Value() <> "" Then
+            If rsWinmdDat.Fields("RTFName").Value() & "" <> "" Then
                 If My.Computer.FileSystem.FileExists(rsWinmdDat.Fields("RTFName").Value()) Then
                     My.Computer.FileSystem.DeleteFile(rsWinmdDat.Fields("RTFName").Value())
                 End If

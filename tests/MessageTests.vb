@@ -104,7 +104,7 @@ Public Class MessageTests
         Next
         AddMessages({"2026-12-15 00:00:00", "Read today", "", Files(0), "", True, False},
                     {"2026-12-14 00:00:00", "Unread", "", Files(2), "", False, False},
-                    {"2026-12-01 00:00:00", "Deleted long ago", "", "", Files(1), True, True})
+                    {"2026-12-01 00:00:00", "Deleted long ago", "", DBNull.Value, Files(1), True, True})
         Dim Log As frmMessageLog = OpenLog(1)
         Assert.False(Log.cmdDelete.Visible)
         Log.DataGridView1.CurrentCell = Log.DataGridView1.Rows(0).Cells(1)
