@@ -80,8 +80,8 @@ Public Class frmMessageLog
             connWinmdDat.Close()
             connWinmdDat = Nothing
         End If
-        ' From here to the end of the sub, errors are ignored, for example when CurrentRow is
-        ' Nothing after the reload.
+        ' From here to the end of the sub, errors are ignored. CurrentRow is Nothing until the
+        ' grid picks a row, and Delete stays hidden until then.
         On Error Resume Next
         If DataGridView1.RowCount = 0 Then
             pnlNothingToDisplay.Visible = True
@@ -90,9 +90,12 @@ Public Class frmMessageLog
             cmdDelete.Visible = False
             cmdCheckForNew.Location = New Point(12, 223)
         Else
-            If DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("IsRead").Value = True Then
+            If DataGridView1.CurrentRow IsNot Nothing AndAlso DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("IsRead").Value = True Then
                 cmdDelete.Visible = True
                 cmdCheckForNew.Location = New Point(200, 223)
+            Else
+                cmdDelete.Visible = False
+                cmdCheckForNew.Location = New Point(106, 223)
             End If
         End If
 
@@ -147,7 +150,7 @@ Public Class frmMessageLog
         ' Files are removed for every deleted message dated on or before the date in
         ' frmMain.txtUpdatedUpto, not only the one just deleted. This runs before the row purge
         ' because the purge loses the file names.
-        rsWinmdDat.Open("select * from MESSAGES where [IsDeleted] = TRUE and [Date] <= #" & Format(Convert.ToDateTime(frmMain.txtUpdatedUpto.Text), "dd-MMM-yyyy") & "# ", connWinmdDat _
+        rsWinmdDat.Open("select * from MESSAGES where [IsDeleted] = TRUE and [Date] <= #" & Format(Convert.ToDateTime(frmMain.txtUpdatedUpto.Text), "yyyy-MM-dd") & "# ", connWinmdDat _
                   , ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockReadOnly)
 
         If rsWinmdDat.EOF = False Then rsWinmdDat.MoveFirst()
@@ -173,7 +176,7 @@ Public Class frmMessageLog
 
         ' Rows are purged only when strictly older than that date, so deleted rows dated on that
         ' day stay in the table with IsDeleted set.
-        connWinmdDat.Execute("delete from MESSAGES where [IsDeleted] = TRUE and [Date] < #" & Format(Convert.ToDateTime(frmMain.txtUpdatedUpto.Text), "dd-MMM-yyyy") & "# ")
+        connWinmdDat.Execute("delete from MESSAGES where [IsDeleted] = TRUE and [Date] < #" & Format(Convert.ToDateTime(frmMain.txtUpdatedUpto.Text), "yyyy-MM-dd") & "# ")
 
         connWinmdDat.Close()
         connWinmdDat = Nothing
@@ -264,6 +267,7 @@ Public Class frmMessageLog
         Else
             MsgBox("Message File is Missing     ", MsgBoxStyle.Critical, "Meta-Data®")
         End If
+        frmMessage.Dispose()
 
         ' The message is marked read whether or not the dialog was shown.
         DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(0).Value = pctMailSeen.BackgroundImage
