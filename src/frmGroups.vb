@@ -175,9 +175,10 @@ Public Class frmGroups
 
                         SYMBOLNM = Trim(SYMBOLNM)
 
+                        Dim RowsBefore As Integer = DataGridView1.Rows.Count
                         SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         SYMBOLNM = Trim(SYMBOLNM) & Space(14 - (Len(Trim(SYMBOLNM))))
-                        SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
+                        If DataGridView1.Rows.Count = RowsBefore Then SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         Exportrow = Exportrow + 1
 
 

@@ -17,11 +17,12 @@ Public Class GroupsSplitsSearchTests
 
     <Fact>
     Public Sub GroupIsListedShownAndCreatedInMetaChart()
-        NewTree()
+        ' INFY is named by its symbol, so a lookup by either form of the symbol finds it; it is listed once.
+        AddSecurity(NewTree() & "\NSE\A-Z\GHI", "INFY", "INFY", #1/5/2026#, 1)
         NewWebDatabase()
         Dim Zip As New MemoryStream
         Using Z As New Ionic.Zip.ZipFile
-            Z.AddEntry("Cement.csv", "ACC" & vbCrLf & "ABB" & vbCrLf)
+            Z.AddEntry("Cement.csv", "ACC" & vbCrLf & "ABB" & vbCrLf & "INFY" & vbCrLf)
             Z.Save(Zip)
         End Using
         Serve("www.groupdownloads.example", "download/mdsg/mdsg.zip", Zip.ToArray)
@@ -33,7 +34,7 @@ Public Class GroupsSplitsSearchTests
         Dim Shown As frmGroupSecurities = Nothing
         Assert.Equal({"frmGroupSecurities"}, FormsOpenedBy(Sub() Click(F, "CheckedListBox1_DoubleClick"), Sub(W) Shown = CType(W, frmGroupSecurities)))
         Assert.Equal("ELDELIN - Cement", Shown.txtName.Text)
-        Assert.Equal({"ABB LTD|ABB", "ACC LTD|ACC"}, Shown.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(0).Value & "|" & R.Cells(1).Value).ToArray)
+        Assert.Equal({"ABB LTD|ABB", "ACC LTD|ACC", "INFY|INFY"}, Shown.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells(0).Value & "|" & R.Cells(1).Value).ToArray)
 
         Click(F, "btnSelectAll_Click")
         Assert.Equal(1, F.CheckedListBox1.CheckedItems.Count)
@@ -41,7 +42,7 @@ Public Class GroupsSplitsSearchTests
         Assert.Contains("Security Group(s) Created in Meta-Chart®     ", Boxes)
         Dim Des As New Simple3Des("147852")
         Dim Lines As String() = File.ReadAllLines(Path.Combine(Environment.GetEnvironmentVariable("META_DATA_SYSDIR"), "mcg", "ELDELIN - Cement.g"))
-        Assert.Equal({"ABB LTD|ABB|F2.DAT", "ACC LTD|ACC|F1.DAT"}, Lines.Select(Function(L) L.Split(","c).Select(Function(x) Des.DecryptData(x)).ToArray).
+        Assert.Equal({"ABB LTD|ABB|F2.DAT", "ACC LTD|ACC|F1.DAT", "INFY|INFY|F1.DAT"}, Lines.Select(Function(L) L.Split(","c).Select(Function(x) Des.DecryptData(x)).ToArray).
                      Select(Function(x) x(0) & "|" & x(1) & "|" & Path.GetFileName(x(2))).ToArray)
         Click(F, "btnUnSelectAll_Click")
         Assert.Equal(0, F.CheckedListBox1.CheckedItems.Count)
