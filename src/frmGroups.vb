@@ -72,7 +72,7 @@ Public Class frmGroups
                             entry.Extract(mdsgDir, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
                         End If
                     Next
-                    zit = Nothing
+                    zit.Dispose()
                 End If
 
                 Sleep(3000)
@@ -177,7 +177,7 @@ Public Class frmGroups
 
                         Dim RowsBefore As Integer = DataGridView1.Rows.Count
                         SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
-                        SYMBOLNM = Trim(SYMBOLNM) & Space(14 - (Len(Trim(SYMBOLNM))))
+                        SYMBOLNM = Trim(SYMBOLNM).PadRight(14)
                         If DataGridView1.Rows.Count = RowsBefore Then SearchSymbolInDirectories(di.GetDirectories, SYMBOLNM)
                         Exportrow = Exportrow + 1
 
@@ -226,6 +226,7 @@ Public Class frmGroups
         DataGridView1.Rows(RowId).Cells(2).Value = Trim(sFileName)
 
 Err_SearchSymbolInDirectories:
+        If objSf IsNot Nothing Then objSf.CloseSearch()
     End Sub
 
     Private Sub CreateSecurityGroup(ByVal FLNM)
