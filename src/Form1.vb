@@ -101,7 +101,7 @@ Public Class Form1
         Dim oMLReader As New METALIBLib.MLReaderClass
 
         ' open directory
-        oMLReader.OpenDirectory(MetaDataPath & "\NSE\INDICES")
+        oMLReader.OpenDirectory(SecurityPath)
 
         ' open security
         With oMLReader
@@ -125,7 +125,7 @@ Public Class Form1
         Dim oMLReader As New METALIBLib.MLReaderClass
 
         ' open directory
-        oMLReader.OpenDirectory(MetaDataPath & "\NSE\INDICES")
+        oMLReader.OpenDirectory(SecurityPath)
 
         ' process each item in the listbox
         ' always pad the symbol to 14 length
@@ -148,7 +148,7 @@ Public Class Form1
         Dim oMLWriter As New METALIBLib.MLWriterClass
 
         ' open directory
-        oMLWriter.OpenDirectory(MetaDataPath & "\NSE\INDICES")
+        oMLWriter.OpenDirectory(SecurityPath)
 
         ' Change Symbol & Name
         oMLWriter.ChangeSecurityRecord(ListBox1.Text, txtNName.Text.PadRight(45), txtNSymbol.Text.PadRight(14))
@@ -161,7 +161,7 @@ Public Class Form1
         ListBox1.Items.Clear()
         Dim oMLReader As New METALIBLib.MLReaderClass
         ' open directory & put information in a listbox
-        oMLReader.OpenDirectory(MetaDataPath & "\NSE\INDICES")
+        oMLReader.OpenDirectory(SecurityPath)
 
         Do While oMLReader.iMaRecordsLeft > 0
             oMLReader.ReadMaster()
@@ -189,7 +189,7 @@ Public Class Form1
 
         Symbol = ListBox1.Text
         s = ""
-        fn = MetaDataPath & "\NSE\INDICES"
+        fn = SecurityPath
         Name = ""
        
         Dim oMLReader As New METALIBLib.MLReaderClass

@@ -17,8 +17,8 @@ Public Class IndexEditorTests
         Return Editor
     End Function
 
-    Private Shared Function NewIndices() As String
-        Dim Indices As String = NewDataTree(#1/9/2026#) & "\NSE\INDICES"
+    Private Shared Function NewIndices(Optional ByVal Folder As String = "INDICES") As String
+        Dim Indices As String = NewDataTree(#1/9/2026#) & "\NSE\" & Folder
         AddSecurity(Indices, "NIFTY", "S&P CNX NIFTY", #1/5/2026#, 3)
         AddSecurity(Indices, "CNXIT", "CNX IT", #1/5/2026#, 3)
         Return Indices
@@ -42,9 +42,10 @@ Public Class IndexEditorTests
         Return List.Items.Cast(Of String).Select(Function(S) S.Trim()).ToArray()
     End Function
 
+    ' The indices of the folder the user picks, here NSE\NIFTY rather than NSE\INDICES.
     <Fact>
     Public Sub LoadListsTheIndicesWhichAreShownCopiedUpdatedAndNamed()
-        Dim Editor As Form1 = OpenEditor(NewIndices())
+        Dim Editor As Form1 = OpenEditor(NewIndices("NIFTY"))
         Assert.Equal({"CNXIT", "NIFTY"}, Texts(Editor.ListBox1))
         Assert.Equal(9, Editor.ComboBox1.Items.Count)
         Assert.Equal("S&P CNX NIFTY", Editor.ComboBox1.Text)
