@@ -127,6 +127,7 @@ Public Class Form1
         ' open directory
         oMLReader.OpenDirectory(SecurityPath)
 
+        ListBox2.Items.Clear()
         ' process each item in the listbox
         ' always pad the symbol to 14 length
         For i = 0 To ListBox1.Items.Count - 1
