@@ -57,7 +57,7 @@ Public Class frmSearchSecurity
 
         My.Application.DoEvents()
 
-        If DataGridView1.RowCount = 0 Then
+        If XX < 0 Then
             Label1.Text = "No Securities were found" _
              & vbNewLine _
              & vbNewLine _
