@@ -222,9 +222,9 @@ Public Class frmUpdateSecurities
             Case 12         'Response Completed
                 'There are only certain headers allowed in this object.  
                 'See winInet's HTTPQueryInfo section in the MSDN documentation for more info
-                errHeader = Inet1.GetHeader
-                ' Or evaluates both tests and matches 401 or 407 anywhere in the header text;
-                ' after the message the page is still read and appended.
+                errHeader = Split(Inet1.GetHeader, vbCrLf)(0)
+                ' Or evaluates both tests and matches 401 or 407 in the status line, the first
+                ' header line; after the message the page is still read and appended.
                 If InStr(1, errHeader, "407", CompareMethod.Text) _
                   Or InStr(1, errHeader, "401", CompareMethod.Text) Then _
                   MsgBox("Access is denied. Try adding a Username and Password")
