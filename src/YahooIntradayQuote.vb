@@ -66,8 +66,8 @@ Class YahooIntradayQuote
             Dim i As Integer
             Dim qu() As Quote
             Dim gmtoffset As Long = Split(lines(4), ":", Compare:=CompareMethod.Binary)(1)
-            ' With 14 or fewer lines qu is never sized, and Nothing is returned.
-            If (lines.Length - 14) > 0 Then
+            ' With 15 or fewer lines qu is never sized, and Nothing is returned.
+            If (lines.Length - 15) > 0 Then
                 ReDim qu(0 To lines.Length - 17)
 
                 'fill list
@@ -78,7 +78,7 @@ Class YahooIntradayQuote
                     ' reversed against the reply.
                     qu(qu.Length - 1 - i + 15) = New Quote(CalcDate(items(0)), _
                                                            CalcTime(items(0), gmtoffset), _
-                                                           items(1), items(2), items(3), items(4), 0, items(5))
+                                                           items(4), items(2), items(3), items(1), 0, items(5))
                 Next
             End If
 

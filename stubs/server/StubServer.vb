@@ -286,7 +286,7 @@ Module StubServer
     End Function
 
     ' Last day's minute bars. YahooIntradayQuote reads gmtoffset from line 5, bars from line 16 to the
-    ' line before the final empty one, as Timestamp,open,high,low,close,volume; it takes 60 s off each
+    ' line before the final empty one, as Timestamp,close,high,low,open,volume; it takes 60 s off each
     ' timestamp, so a bar is sent with the Unix time of its end.
     Private Function YahooChart(ByVal sym As String) As String
         Dim all = Bars(sym, True)
@@ -299,13 +299,13 @@ Module StubServer
         For Each ln In {"uri:/instrument/1.0/" & sym & "/chartdata;type=quote;range=1d/csv/", "ticker:" & sym.ToLowerInvariant(), _
                         "unit:MIN", "timezone:IST", "gmtoffset:" & GmtOffset, "previous_close:" & N(PrevClose(sym, day, bs(0).O)), _
                         "range:" & day.ToString("yyyyMMdd", Inv) & "," & ts.First() & "," & ts.Last(), "Timestamp:" & ts.First() & "," & ts.Last(), _
-                        "labels:" & String.Join(",", ts.Where(Function(t, k) bs(k).T.Minute = 0)), "values:Timestamp,open,high,low,close,volume", _
+                        "labels:" & String.Join(",", ts.Where(Function(t, k) bs(k).T.Minute = 0)), "values:Timestamp,close,high,low,open,volume", _
                         "close:" & mm(Function(b) b.C), "high:" & mm(Function(b) b.H), "low:" & mm(Function(b) b.L), _
                         "open:" & mm(Function(b) b.O), "volume:" & mm(Function(b) b.V)}
             sb.Append(ln & vbLf)
         Next
         For k = 0 To bs.Count - 1
-            sb.Append(ts(k) & "," & N(bs(k).O) & "," & N(bs(k).H) & "," & N(bs(k).L) & "," & N(bs(k).C) & "," & N(bs(k).V) & vbLf)
+            sb.Append(ts(k) & "," & N(bs(k).C) & "," & N(bs(k).H) & "," & N(bs(k).L) & "," & N(bs(k).O) & "," & N(bs(k).V) & vbLf)
         Next
         Return sb.ToString()
     End Function
