@@ -29,9 +29,9 @@ Friend Class BSEEODQuote
             Dim StringRetrieved As String
             Dim ReadQuotes() As Quote
 
-            ' GetMonth, GetDay and GetYear split the culture's date text on "/" and treat it as
-            ' day/month/year. For example, "25/12/2012" becomes ENDDATE=12-25-2012.
-            WebRequestObject = Net.WebRequest.Create("http://charting.bseindia.com/charting/history.asp?SYMBOL=" & SymbolName & "&period=days&ENDDATE=" & GetMonth(CStr(EndDate)) & "-" & GetDay(CStr(EndDate)) & "-" & GetYear(CStr(EndDate)) & "&STARTDATE=" & GetMonth(CStr(StartDate)) & "-" & GetDay(CStr(StartDate)) & "-" & GetYear(CStr(StartDate)) & "&CHARTTYPE=0")
+            ' GetMonth, GetDay and GetYear split the date text, written day/month/year whatever the
+            ' culture, on "/". For example, "25/12/2012" becomes ENDDATE=12-25-2012.
+            WebRequestObject = Net.WebRequest.Create("http://charting.bseindia.com/charting/history.asp?SYMBOL=" & SymbolName & "&period=days&ENDDATE=" & GetMonth(Format(EndDate, "dd\/MM\/yyyy")) & "-" & GetDay(Format(EndDate, "dd\/MM\/yyyy")) & "-" & GetYear(Format(EndDate, "dd\/MM\/yyyy")) & "&STARTDATE=" & GetMonth(Format(StartDate, "dd\/MM\/yyyy")) & "-" & GetDay(Format(StartDate, "dd\/MM\/yyyy")) & "-" & GetYear(Format(StartDate, "dd\/MM\/yyyy")) & "&CHARTTYPE=0")
             ' Any exception from here on is caught below, and the function then returns Nothing.
             WebResponseObject = WebRequestObject.GetResponse
             BSEStreamReader = New System.IO.StreamReader(WebResponseObject.GetResponseStream)
@@ -90,18 +90,16 @@ Friend Class BSEEODQuote
     End Function
 
     ''' <summary>
-    ''' Swaps the first two "/" parts and drops their leading zeros, then parses the text with CDate
-    ''' under the current culture. For example, "05/03/2012" becomes "3/5/2012".
+    ''' Reads the "/" parts as month/day/year, whatever the culture. For example, "05/03/2012" is
+    ''' 3 May 2012.
     ''' </summary>
     Private Function FixDate(ByVal Datefix As String) As Date
         Dim DateParts() As String = Split(Datefix, "/")
-        Dim output As String
-        output = CStr(CInt(Convert.ToInt16(DateParts(1)))) & "/" & CStr(CInt(Convert.ToInt16(DateParts(0)))) & "/" & DateParts(2)
-        FixDate = CDate(output)
+        FixDate = New Date(DateParts(2), DateParts(0), DateParts(1))
     End Function
 
     ''' <summary>
-    ''' Takes the first "/" part of the date text, so it depends on a day-first date format.
+    ''' Takes the first "/" part of the date text, which the caller writes day first.
     ''' </summary>
     Private Function GetDay(ByVal datetosplit As String) As String
         Dim OutputDate() As String

@@ -23,14 +23,14 @@ Friend Class GoogleEODQuote
 
             Dim symbolData0 As String
             symbolData0 = symbolsStream0.ReadToEnd()
+            symbolsResponse0.Close()
             ' Quotes, CR and LF are all removed before splitting on commas, so the reply must be a
             ' single line. A second line would merge into the last field.
             symbols = Split(Replace(Replace(Replace(symbolData0, """", ""), vbCr, ""), vbLf, ""), ",")
         Dim smb0(2) As String
             smb0 = Split(symbols(0), "/")
-            ' The first two slash-separated date parts are swapped to day/month/year order before
-            ' CDate, which reads the text using the current culture's date order.
-            Dim rdate0 As Date = CDate(smb0(1) & "/" & smb0(0) & "/" & smb0(2))
+            ' The date comes as month/day/year and is built from its parts, whatever the culture.
+            Dim rdate0 As Date = New Date(smb0(2), smb0(0), smb0(1))
             Dim quo As Quote = New Quote(rdate0, symbols(1), symbols(2), symbols(3), symbols(4), 0, symbols(5))
             Return quo
         Catch ex As Exception
@@ -64,10 +64,10 @@ Friend Class GoogleEODQuote
             assigni = 1
             output0 = Split(Replace(symbolData, vbCr, ""), vbLf)
             If output0.Length - 3 > 0 Then
-                ' Each data line gets one slot. A reply of N lines gives N - 1 slots, at indices 0
-                ' to N - 2.
-                ReDim quotes(output0.Length - 2)
-                For i = 1 To output0.Length - 1
+                ' Each data line gets one slot. The reply ends with a line break, so its N lines
+                ' (the last one empty) give N - 2 slots, at indices 0 to N - 3.
+                ReDim quotes(output0.Length - 3)
+                For i = 1 To output0.Length - 2
                     outputelement = Split(output0(i), ",")
 
                     ' A row dated StartDate is not stored. Instead the array shrinks by one, so no

@@ -14,14 +14,14 @@ Friend Class YahooEODQuote
             Dim resp As System.Net.WebResponse = req.GetResponse()
             Dim sr As New System.IO.StreamReader(resp.GetResponseStream())
             Dim responseReadToEnd As String = sr.ReadToEnd()
+            resp.Close()
             ' Quotes and line breaks are removed, so the single reply line splits cleanly on
             ' commas.
             Dim aData() As String = Split(Replace(Replace(Replace(responseReadToEnd, Chr(34), ""), Chr(13), ""), Chr(10), ""), ",")
             Dim dateparts(2) As String
             dateparts = Split(aData(0), "/")
-            ' The first two date parts are swapped before CDate parses the string by the current
-            ' culture.
-            Dim thisQuote As New Quote(CDate(dateparts(1) & "/" & dateparts(0) & "/" & dateparts(2)), aData(1), aData(2), aData(3), aData(4), 0, aData(5))
+            ' The date comes as month/day/year and is built from its parts, whatever the culture.
+            Dim thisQuote As New Quote(New Date(dateparts(2), dateparts(0), dateparts(1)), aData(1), aData(2), aData(3), aData(4), 0, aData(5))
             Return (thisQuote)
         Catch ex As Exception
             ' The original error is kept as the inner exception.

@@ -44,16 +44,24 @@ Public Class OnlineUpdateTests
         Assert.True(Condition())
     End Sub
 
+    ' Culture: the program's culture for the fetch, when not the tests' day-first one.
     <Theory>
     <InlineData(DataProviders.Service.YahooEOD, False, 5)>
     <InlineData(DataProviders.Service.GoogleEOD, False, 5)>
     <InlineData(DataProviders.Service.BSEEOD, False, 5)>
+    <InlineData(DataProviders.Service.BSEEOD, False, 5, "en-US")>
     <InlineData(DataProviders.Service.YahooEOD, True, 7)>
-    Public Sub MetafileUpdateAddsTheMissingDaysFromEachEodService(ByVal Service As DataProviders.Service, ByVal Delayed20min As Boolean, ByVal Count As Integer)
+    Public Sub MetafileUpdateAddsTheMissingDaysFromEachEodService(ByVal Service As DataProviders.Service, ByVal Delayed20min As Boolean, ByVal Count As Integer, Optional ByVal Culture As String = Nothing)
         Dim Sym As String = NewSymbol()
         Dim P As Portfolio = NewPortfolio(Sym)
         Dim M As Metafile = P.Security(Sym)
-        Assert.Equal(CLng(Count), M.Update(Service, False, Delayed20min))
+        Dim Before As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        If Culture IsNot Nothing Then Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture)
+        Try
+            Assert.Equal(CLng(Count), M.Update(Service, False, Delayed20min))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Before
+        End Try
         Assert.Equal(CLng(Count), M.LastUpdateQuoteCount)
         M.Save()
         Dim Stored As Metafile = StoredQuotes(P, Sym)
@@ -86,6 +94,39 @@ Public Class OnlineUpdateTests
         Assert.Equal(#1/12/2026#, M.GetQuote(4).QDate)
         Assert.Equal(91900.0!, M.GetQuote(4).QTime)
         Assert.Equal(14.0!, M.GetQuote(4).QOpen)
+        Assert.Equal(11.0!, M.GetQuote(4).QClose)
+    End Sub
+
+    ' Each call lets its connection go, so more calls than the two connections allowed per host
+    ' do not wait for one.
+    <Fact>
+    Public Sub TodayQuoteCalledAgainAndAgainDoesNotStall()
+        Dim Sym As String = NewSymbol()
+        Serve("quotes", Sym & ".csv", "2026-01-12,200,210,190,205,5000")
+        Dim Calls As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub()
+                                                                         For k As Integer = 1 To 3
+                                                                             Assert.Equal(205.0!, New GoogleEODQuote().TodayQuote(Sym).QClose)
+                                                                         Next
+                                                                     End Sub)
+        Assert.True(Calls.Wait(20000))
+    End Sub
+
+    ' The snapshot's date comes month first ("1/13/2026"), whatever the program's culture.
+    <Theory>
+    <InlineData(DataProviders.Service.YahooEOD)>
+    <InlineData(DataProviders.Service.GoogleEOD)>
+    Public Sub TodayQuoteReadsTheSnapshotDateUnderAMonthFirstCulture(ByVal Service As DataProviders.Service)
+        Dim Sym As String = NewSymbol()
+        Serve("quotes", Sym & ".csv", "2026-01-12,200,210,190,205,5000" & vbLf & "2026-01-13,201,211,191,206,6000")
+        Dim Before As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim Q As Quote = If(Service = DataProviders.Service.YahooEOD, New YahooEODQuote().TodayQuote(Sym), New GoogleEODQuote().TodayQuote(Sym))
+            Assert.Equal(#1/13/2026#, Q.QDate)
+            Assert.Equal(206.0!, Q.QClose)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Before
+        End Try
     End Sub
 
     <Fact>

@@ -266,12 +266,12 @@ Module StubServer
         Return sb.ToString()
     End Function
 
-    ' GoogleEODQuote reads every line after the header as a row, so there is no line break at the end.
+    ' Rows end with a line break, the last one too, as Google's reply does.
     Private Function GoogleTable(ByVal sym As String, ByVal s As Date, ByVal e As Date) As String
         Dim rows = Between(sym, s, e)
         If rows Is Nothing Then Return Nothing
         Return String.Join(vbLf, {"Date,Open,High,Low,Close,Volume"}.Concat(Enumerable.Reverse(rows).Select( _
-            Function(b) b.T.ToString("d-MMM-yy", Inv) & "," & N(b.O) & "," & N(b.H) & "," & N(b.L) & "," & N(b.C) & "," & N(b.V))))
+            Function(b) b.T.ToString("d-MMM-yy", Inv) & "," & N(b.O) & "," & N(b.H) & "," & N(b.L) & "," & N(b.C) & "," & N(b.V)))) & vbLf
     End Function
 
     ' BSEEODQuote drops the last character, splits at LF & "History:" and reads the pieces from the third on.
