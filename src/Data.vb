@@ -95,6 +95,7 @@ Public Class Data
         ' A new dictionary on each call keeps keys from an earlier call from being added twice,
         ' which Scripting.Dictionary.Add rejects with an error.
         pDictValues = New Scripting.DictionaryClass
+        ReturnVal = Nothing
 
         With Me
             Dim isConnected As Boolean
@@ -118,7 +119,8 @@ Public Class Data
                 pDictValues.Add("ToDate", Trim(TDate))
 
                 Execute = PostRequest(PostURL)
-                ' ReturnVal is set only on failure. ReturnValue turns an unset value into "Pass".
+                ' ReturnVal is set only on failure; it is cleared at the start of each call.
+                ' ReturnValue turns an unset value into "Pass".
                 If Execute = False Then ReturnVal = "Failed"
             Else
                 ReturnVal = "Failed"
@@ -222,6 +224,7 @@ Public Class Data
         Else
             'Unable to open request
             Disconnect()
+            Exit Function
         End If
 
         If sVerb = "POST" Then
@@ -251,6 +254,9 @@ Public Class Data
         InternetCloseHandle(plRequest)
         InternetCloseHandle(plConnection)
         InternetCloseHandle(plHandle)
+        plRequest = 0
+        plConnection = 0
+        plHandle = 0
         My.Application.DoEvents()
     End Sub
 

@@ -216,6 +216,9 @@ Public Class OnlineUpdateTests
         D.Index = "H6 NO SUCH INDEX"
         Assert.False(D.Execute("147852"))
         Assert.Equal("Failed", D.ReturnValue)
+        D.Index = Ndx
+        Assert.True(D.Execute("147852"))
+        Assert.Equal("Pass", D.ReturnValue)
     End Sub
 
     <Fact>
