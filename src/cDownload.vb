@@ -428,9 +428,9 @@ ErrHnd:
         End If
         Dim stream As IO.Stream = resp.GetResponseStream
         Dim fs As New IO.FileStream(strFullFolder, IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.None)
-        ' Timer counts seconds since midnight. i goes up by at most one per block once a second
-        ' has passed, so it counts elapsed seconds only while blocks keep arriving at least once a
-        ' second.
+        ' Timer counts seconds since midnight, back to 0 at midnight. i goes up by at most one per
+        ' block once a second has passed, so it counts elapsed seconds only while blocks keep
+        ' arriving at least once a second.
         Dim dblLastTime As Double = DateAndTime.Timer + 1
         lngBytesRecieved = stream.Read(bytRem, 0, m_BufferSize)
         Do While lngBytesRecieved > 0 And m_blnCancel = False
@@ -440,7 +440,8 @@ ErrHnd:
             ' DoEvents lets the UI thread run a CancelDownload handler and repaint between blocks.
             ' The loop then sees the flag before the next write.
             Application.DoEvents()
-            If dblLastTime <= DateAndTime.Timer Then
+            ' A last time more than a second ahead means the timer wrapped at midnight.
+            If dblLastTime <= DateAndTime.Timer Or dblLastTime - DateAndTime.Timer > 1 Then
                 i += 1
                 dblLastTime = DateAndTime.Timer + 1
             End If
@@ -471,9 +472,10 @@ ErrHnd:
         fs.Flush()
         fs.Close()
         fs = Nothing
-        ' If CDate cannot parse the header it raises, so the method returns False even though the
-        ' file has been fully written.
-        If m_blnCancel = False Then IO.File.SetLastWriteTime(strFullFolder, CDate(resp.Headers("Last-Modified")))
+        ' The server's date is read as HTTP writes it, whatever the culture. Without a readable
+        ' Last-Modified header the file keeps the time it was written.
+        Dim dtModified As Date
+        If m_blnCancel = False AndAlso Date.TryParse(resp.Headers("Last-Modified"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtModified) Then IO.File.SetLastWriteTime(strFullFolder, dtModified)
         If m_blnCancel = False Then resp.Close()
         resp = Nothing
         Return True

@@ -242,6 +242,12 @@ Public Class OnlineUpdateTests
         Assert.False(D.DownloadFile(Target, "http://www.updates-server.example/download/missing-" & Name, True, 10000, ErrNum, ErrSrc, ErrDesc))
         Assert.NotEqual(0, ErrNum)
         Assert.Contains("404", ErrDesc)
+        ' A generated reply (a quote table) comes without Last-Modified; it is downloaded all the same.
+        Dim Sym As String = NewSymbol()
+        Serve("quotes", Sym & ".csv", "2026-01-12,200,210,190,205,5000")
+        Dim Table As String = Path.Combine(NewFolder(), "table.csv")
+        Assert.True(D.DownloadFile(Table, "http://ichart.finance.yahoo.com/table.csv?s=" & Sym & "&a=0&b=5&c=2026&d=0&e=12&f=2026&g=d", True, 10000, ErrNum, ErrSrc, ErrDesc), ErrDesc)
+        Assert.Contains("2026-01-12,200,210,190,205,5000", File.ReadAllText(Table))
     End Sub
 
 End Class

@@ -17,7 +17,7 @@
 '   <data>/quotes/<SYMBOL>.intraday.csv  minute bars: yyyy-MM-dd HH:mm,Open,High,Low,Close,Volume, the
 '                                        time being the bar's exchange time (IST, GMT+5:30)
 '
-' Generated replies (from the quote files):
+' Generated replies (from the quote files; as dynamic content, without Last-Modified):
 '   POST www.nseindia.com/<any> IndexType=..&FromDate=..&ToDate=.. (Data.Execute) writes
 '        <data>/www.nseindia.com/content/indices/histdata/<IndexType><FromDate>-<ToDate>.csv,
 '        the file Form1.Button1 then downloads (rows FromDate..ToDate, dd-MMM-yyyy, oldest first).
@@ -48,7 +48,7 @@ Module StubServer
         Public Status As String = "200 OK"
         Public Type As String = "text/plain"
         Public Body As Byte()
-        Public Modified As Date = Date.UtcNow
+        Public Modified As Date?
     End Class
 
     Private Class Bar
@@ -125,7 +125,7 @@ Module StubServer
                 Dim r = Route(method, host, Uri.UnescapeDataString(target), Form(query), body)
                 Console.WriteLine(method & " " & host & req(1) & " -> " & r.Status)
                 Write(s, "HTTP/1.1 " & r.Status & vbCrLf & "Content-Type: " & r.Type & vbCrLf & _
-                      "Content-Length: " & r.Body.Length & vbCrLf & "Last-Modified: " & r.Modified.ToString("r", Inv) & vbCrLf & _
+                      "Content-Length: " & r.Body.Length & vbCrLf & If(r.Modified.HasValue, "Last-Modified: " & r.Modified.Value.ToString("r", Inv) & vbCrLf, "") & _
                       "Connection: close" & vbCrLf & vbCrLf)
                 If method <> "HEAD" Then s.Write(r.Body, 0, r.Body.Length)
                 s.Flush()
