@@ -17,7 +17,7 @@
 '   <data>/quotes/<SYMBOL>.intraday.csv  minute bars: yyyy-MM-dd HH:mm,Open,High,Low,Close,Volume, the
 '                                        time being the bar's exchange time (IST, GMT+5:30)
 '
-' Generated replies (from the quote files):
+' Generated replies (from the quote files; as dynamic content, without Last-Modified):
 '   POST www.nseindia.com/<any> IndexType=..&FromDate=..&ToDate=.. (Data.Execute) writes
 '        <data>/www.nseindia.com/content/indices/histdata/<IndexType><FromDate>-<ToDate>.csv,
 '        the file Form1.Button1 then downloads (rows FromDate..ToDate, dd-MMM-yyyy, oldest first).
@@ -48,7 +48,7 @@ Module StubServer
         Public Status As String = "200 OK"
         Public Type As String = "text/plain"
         Public Body As Byte()
-        Public Modified As Date = Date.UtcNow
+        Public Modified As Date?
     End Class
 
     Private Class Bar
@@ -125,7 +125,7 @@ Module StubServer
                 Dim r = Route(method, host, Uri.UnescapeDataString(target), Form(query), body)
                 Console.WriteLine(method & " " & host & req(1) & " -> " & r.Status)
                 Write(s, "HTTP/1.1 " & r.Status & vbCrLf & "Content-Type: " & r.Type & vbCrLf & _
-                      "Content-Length: " & r.Body.Length & vbCrLf & "Last-Modified: " & r.Modified.ToString("r", Inv) & vbCrLf & _
+                      "Content-Length: " & r.Body.Length & vbCrLf & If(r.Modified.HasValue, "Last-Modified: " & r.Modified.Value.ToString("r", Inv) & vbCrLf, "") & _
                       "Connection: close" & vbCrLf & vbCrLf)
                 If method <> "HEAD" Then s.Write(r.Body, 0, r.Body.Length)
                 s.Flush()
@@ -266,12 +266,12 @@ Module StubServer
         Return sb.ToString()
     End Function
 
-    ' GoogleEODQuote reads every line after the header as a row, so there is no line break at the end.
+    ' Rows end with a line break, the last one too, as Google's reply does.
     Private Function GoogleTable(ByVal sym As String, ByVal s As Date, ByVal e As Date) As String
         Dim rows = Between(sym, s, e)
         If rows Is Nothing Then Return Nothing
         Return String.Join(vbLf, {"Date,Open,High,Low,Close,Volume"}.Concat(Enumerable.Reverse(rows).Select( _
-            Function(b) b.T.ToString("d-MMM-yy", Inv) & "," & N(b.O) & "," & N(b.H) & "," & N(b.L) & "," & N(b.C) & "," & N(b.V))))
+            Function(b) b.T.ToString("d-MMM-yy", Inv) & "," & N(b.O) & "," & N(b.H) & "," & N(b.L) & "," & N(b.C) & "," & N(b.V)))) & vbLf
     End Function
 
     ' BSEEODQuote drops the last character, splits at LF & "History:" and reads the pieces from the third on.
@@ -286,7 +286,7 @@ Module StubServer
     End Function
 
     ' Last day's minute bars. YahooIntradayQuote reads gmtoffset from line 5, bars from line 16 to the
-    ' line before the final empty one, as Timestamp,open,high,low,close,volume; it takes 60 s off each
+    ' line before the final empty one, as Timestamp,close,high,low,open,volume; it takes 60 s off each
     ' timestamp, so a bar is sent with the Unix time of its end.
     Private Function YahooChart(ByVal sym As String) As String
         Dim all = Bars(sym, True)
@@ -299,13 +299,13 @@ Module StubServer
         For Each ln In {"uri:/instrument/1.0/" & sym & "/chartdata;type=quote;range=1d/csv/", "ticker:" & sym.ToLowerInvariant(), _
                         "unit:MIN", "timezone:IST", "gmtoffset:" & GmtOffset, "previous_close:" & N(PrevClose(sym, day, bs(0).O)), _
                         "range:" & day.ToString("yyyyMMdd", Inv) & "," & ts.First() & "," & ts.Last(), "Timestamp:" & ts.First() & "," & ts.Last(), _
-                        "labels:" & String.Join(",", ts.Where(Function(t, k) bs(k).T.Minute = 0)), "values:Timestamp,open,high,low,close,volume", _
+                        "labels:" & String.Join(",", ts.Where(Function(t, k) bs(k).T.Minute = 0)), "values:Timestamp,close,high,low,open,volume", _
                         "close:" & mm(Function(b) b.C), "high:" & mm(Function(b) b.H), "low:" & mm(Function(b) b.L), _
                         "open:" & mm(Function(b) b.O), "volume:" & mm(Function(b) b.V)}
             sb.Append(ln & vbLf)
         Next
         For k = 0 To bs.Count - 1
-            sb.Append(ts(k) & "," & N(bs(k).O) & "," & N(bs(k).H) & "," & N(bs(k).L) & "," & N(bs(k).C) & "," & N(bs(k).V) & vbLf)
+            sb.Append(ts(k) & "," & N(bs(k).C) & "," & N(bs(k).H) & "," & N(bs(k).L) & "," & N(bs(k).O) & "," & N(bs(k).V) & vbLf)
         Next
         Return sb.ToString()
     End Function
