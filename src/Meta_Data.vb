@@ -330,15 +330,15 @@ HistFilesDone:
     ''' a listing date after 01-JAN-2009.
     ''' </summary>
     Public Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        Dim iColumnNo As Integer = 0
-        Dim NTesting As String = ""
-        Dim NUnderlying As String = ""
-        Dim NInstrument As String = ""
+        Dim iLineNo As Integer = 0
         Dim NSymbol As String = ""
-        Dim NExpiryDate As String = ""
-        Dim NOptionType As String = ""
-        Dim NStrikePrice As String = ""
-        Dim NISINCode As String = ""
+        Dim NCompanyName As String = ""
+        Dim NSeries As String = ""
+        Dim NDateOfListing As String = ""
+        Dim NPaidUpValue As String = ""
+        Dim NMarketLot As String = ""
+        Dim NISIN As String = ""
+        Dim NFaceValue As String = ""
 
         Using MyReader As New _
                 Microsoft.VisualBasic.FileIO.TextFieldParser(FileEquityList)
@@ -351,40 +351,36 @@ HistFilesDone:
             'Corrupt lines are skipped. 
             While Not MyReader.EndOfData
                 Try
-                    iColumnNo = MyReader.LineNumber()
+                    iLineNo = MyReader.LineNumber()
                     currentRow = MyReader.ReadFields()
                     Dim iFieldNo As Integer = 1
                     'Loop through the fields in the line. 
                     For Each currentField In currentRow
-                        ' The variable names do not match the columns. The Case comments give the
-                        ' actual column: NTesting holds the symbol, NUnderlying the company name,
-                        ' NInstrument the series, NSymbol the listing date, and NStrikePrice the
-                        ' ISIN.
                         Select Case iFieldNo
                             Case 1  'Symbol
-                                NTesting = ""
-                                NTesting = currentField
-                            Case 2  'Company Name
-                                NUnderlying = ""
-                                NUnderlying = currentField
-                            Case 3  'Series
-                                NInstrument = ""
-                                NInstrument = currentField
-                            Case 4  'DateofListing
                                 NSymbol = ""
                                 NSymbol = currentField
+                            Case 2  'Company Name
+                                NCompanyName = ""
+                                NCompanyName = currentField
+                            Case 3  'Series
+                                NSeries = ""
+                                NSeries = currentField
+                            Case 4  'DateofListing
+                                NDateOfListing = ""
+                                NDateOfListing = currentField
                             Case 5  'PaidUpValue
-                                NExpiryDate = ""
-                                NExpiryDate = currentField
+                                NPaidUpValue = ""
+                                NPaidUpValue = currentField
                             Case 6  'MarketLot
-                                NOptionType = ""
-                                NOptionType = currentField
+                                NMarketLot = ""
+                                NMarketLot = currentField
                             Case 7  'ISIN
-                                NStrikePrice = ""
-                                NStrikePrice = currentField
+                                NISIN = ""
+                                NISIN = currentField
                             Case 8  'FaceValue
-                                NISINCode = ""
-                                NISINCode = currentField
+                                NFaceValue = ""
+                                NFaceValue = currentField
                         End Select
                         iFieldNo = iFieldNo + 1
                         ' The loop exits after the seventh field, so columns from the eighth on
@@ -394,23 +390,22 @@ HistFilesDone:
                         End If
                     Next
                     ' The header row is parsed, then skipped here.
-                    If iColumnNo = 1 Then
+                    If iLineNo = 1 Then
                         Continue While
                     End If
-                    ' NSymbol holds the date of listing. Only listings after 01-JAN-2009 are
-                    ' considered.
-                    If Convert.ToDateTime(NSymbol) > Convert.ToDateTime("01-JAN-2009") Then
-                        If Mid(NStrikePrice.ToUpper, 1, 3) = "INE" Then
+                    ' Only listings after 01-JAN-2009 are considered.
+                    If Convert.ToDateTime(NDateOfListing) > Convert.ToDateTime("01-JAN-2009") Then
+                        If Mid(NISIN.ToUpper, 1, 3) = "INE" Then
                             ' And evaluates both sides, so FindSecuritySymbol runs for every row,
                             ' whatever the series. A security is created only when it returns an
                             ' empty result.
-                            If FindSecuritySymbol(NTesting) = "" And _
-                                (NInstrument.ToUpper = "EQ" Or _
-                                NInstrument.ToUpper = "BE") Then
-                                Call CreateNEWSecurity(NTesting, NUnderlying, NSymbol)
+                            If FindSecuritySymbol(NSymbol) = "" And _
+                                (NSeries.ToUpper = "EQ" Or _
+                                NSeries.ToUpper = "BE") Then
+                                Call CreateNEWSecurity(NSymbol, NCompanyName, NDateOfListing)
                                 ' Newly created symbols are listed here. Button8 clears this list
                                 ' for each day it processes.
-                                lstSymbolsNotUpdated.Items.Add(NTesting)
+                                lstSymbolsNotUpdated.Items.Add(NSymbol)
                             End If
                         End If
                     End If
