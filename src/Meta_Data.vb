@@ -94,13 +94,13 @@ Public Class Meta_Data
         TextCenter = "Downloading Security Details..."
         Dim SubDir As String
         Dim ManHistFilesPath As String
-        Dim strSys As New System.Text.StringBuilder(255)
+        Dim strSys As New System.Text.StringBuilder(MAX_PATH)
         Dim LocalFileName As String
         Dim LocalFileNameMDU2 As String
 
-        ' The 255-character buffer receives the system directory. mdsi.dat, mdu2.dat and the mdsg
+        ' The MAX_PATH buffer receives the system directory. mdsi.dat, mdu2.dat and the mdsg
         ' folder are all kept there.
-        Call GetSystemDirectory(strSys, 255)
+        Call GetSystemDirectory(strSys, MAX_PATH)
         LocalFileName = strSys.ToString & "\" & "mdsi.dat"
 
         ' A failed download is only listed in lstListFilesNOTDownloaded. The remaining downloads
@@ -831,8 +831,8 @@ HistFilesDone:
                     My.Application.DoEvents()
                     objWriter = New METALIBLib.MLWriter
                     objWriter.OpenDirectory(sDirPath)
-                    sbSysDir = New System.Text.StringBuilder(255)
-                    Call GetSystemDirectory(sbSysDir, 255)
+                    sbSysDir = New System.Text.StringBuilder(MAX_PATH)
+                    Call GetSystemDirectory(sbSysDir, MAX_PATH)
                     sDBPath = sbSysDir.ToString & "\winmd.dat"
                     objConnection.CursorLocation = adUseClient
                     objConnection.Open("Driver={Microsoft Access Driver (*.mdb)};PWD=YOUR_DB_PASSWORD;DBQ=" & sDBPath & "", "", "", -1)
@@ -928,8 +928,8 @@ HistFilesDone:
                 My.Application.DoEvents()
                 objWriterN = New METALIBLib.MLWriter
                 objWriterN.OpenDirectory(sDirPath)
-                sbSysDirN = New System.Text.StringBuilder(255)
-                Call GetSystemDirectory(sbSysDirN, 255)
+                sbSysDirN = New System.Text.StringBuilder(MAX_PATH)
+                Call GetSystemDirectory(sbSysDirN, MAX_PATH)
                 sDBPathN = sbSysDirN.ToString & "\winmd.dat"
                 objConnection.CursorLocation = adUseClient
                 objConnection.Open("Driver={Microsoft Access Driver (*.mdb)};PWD=YOUR_DB_PASSWORD;DBQ=" & sDBPathN & "", "", "", -1)
