@@ -1272,16 +1272,14 @@ L1:
         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Chart", "LastPath", LastPTH)
     End Sub
     Public Function GetLastSecurityPath() As String
-        Dim LastPath As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Data", "LastPath", "")
-        Return (LastPath)
+        Return My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Data", "LastPath", "")
     End Function
     Public Sub SaveMetaDataPath(ByVal ApplicationPath As String)
 
         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Data", "ApplicationPath", ApplicationPath)
     End Sub
     Public Function GetMetaDataPath() As String
-        Dim ApplicationPath As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Data", "ApplicationPath", "")
-        Return (ApplicationPath)
+        Return My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ELDELIN Solutions\Meta-Data", "ApplicationPath", "")
     End Function
     Public Function MetaDataFolderStructure(ByVal MetaDataPath As String) As Boolean
 
