@@ -656,9 +656,9 @@ HistFilesDone:
         Dim iCounter As Integer
         Dim dtDateToCheck As Date
         Dim dtNowDate As Date
-        Dim sBaseDirStr As String
-        Dim sCMMapCheckStr As String
-        Dim sNSEMapNlyCheckStr As String
+        Dim sCMFilePath As String
+        Dim sCMFileToCheck As String
+        Dim sLastUpdationDate As String
         Dim bUpdated As Boolean
         Dim sDATFolderPath As String
         Dim sMDFolderPath As String
@@ -722,12 +722,12 @@ HistFilesDone:
             dtDateToCheck = DateAdd(DateInterval.Day, iCounter, dtLastUpdateDate)
 
             'Create File Name, as Button7 saves it. (i.e. '/TMP/NSE' + ddMONyyyy (default) )
-            sCMMapCheckStr = TMPPath & "\NSE" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
+            sCMFileToCheck = TMPPath & "\NSE" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
                         Mid(MonthName(dtDateToCheck.Month, False).ToUpper, 1, 3) & _
                         dtDateToCheck.Year
             ' After this loop, dtNowDate is the latest day with a NSEddMONyyyy file in TMPPath. If
             ' there is none, it stays today.
-            If My.Computer.FileSystem.FileExists(sCMMapCheckStr) Then
+            If My.Computer.FileSystem.FileExists(sCMFileToCheck) Then
                 dtNowDate = dtDateToCheck
             End If
         Next iCounter
@@ -737,16 +737,16 @@ HistFilesDone:
             dtDateToCheck = DateAdd(DateInterval.Day, iCounter, dtLastUpdateDate)
 
             'Date string stored as last updation date
-            sNSEMapNlyCheckStr = Format(dtDateToCheck.Day, "00") & "-" & MonthInWords(Format(dtDateToCheck.Month, "00")) & "-" & dtDateToCheck.Year
+            sLastUpdationDate = Format(dtDateToCheck.Day, "00") & "-" & MonthInWords(Format(dtDateToCheck.Month, "00")) & "-" & dtDateToCheck.Year
 
             'Create File Name, as used by NSE. (i.e. '/TMP/NSE' + ddMONyyyy (default) )
-            sBaseDirStr = TMPPath & "\NSE" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
+            sCMFilePath = TMPPath & "\NSE" & dtDateToCheck.Day.ToString.PadLeft(2, "0") & _
                         Mid(MonthName(dtDateToCheck.Month, False).ToUpper, 1, 3) & _
                         dtDateToCheck.Year
 
 
             'Check whether file exists or not
-            If My.Computer.FileSystem.FileExists(sBaseDirStr) = True Then
+            If My.Computer.FileSystem.FileExists(sCMFilePath) = True Then
                 If CalledFromFrmMain = False Then
                     Label2.Text = Format(dtDateToCheck, "dd-MMM-yyyy")
                 End If
@@ -754,10 +754,10 @@ HistFilesDone:
                 lstSymbolsNotUpdated.Items.Clear()
                 My.Application.DoEvents()
                 ' The second argument is True only for the day found by the first loop.
-                Call UpdateMSFilesWithDownloadedNSEData(sBaseDirStr, (dtDateToCheck = dtNowDate))
+                Call UpdateMSFilesWithDownloadedNSEData(sCMFilePath, (dtDateToCheck = dtNowDate))
                 ' The last update date is written after each day. A later run then starts from the
                 ' day after the last one applied.
-                Call UpdateLastUpdationDateFile(sNSEMapNlyCheckStr)
+                Call UpdateLastUpdationDateFile(sLastUpdationDate)
                 sDATFolderPath = ""
                 If CalledFromFrmMain = False Then
                     sDATFolderPath = MetaDataPath
