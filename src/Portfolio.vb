@@ -152,24 +152,24 @@ Option Compare Text
         dir = Path
         AdjustSplits = AdjustForSplits
 
-        Dim temp_dwa As Byte(), temp_rwa As Byte()
+        Dim masterdata As Byte(), emasterdata As Byte()
 
         If IsExisting Then
             With New MasterFileDescriptor
-                Dim ms_file As EMasterFileDescriptor
-                ms_file = New EMasterFileDescriptor
+                Dim emfd As EMasterFileDescriptor
+                emfd = New EMasterFileDescriptor
                 Dim count As Int32 = 0
-                Dim master_records() As EMasterFileRecord
+                Dim emasterfilerecords() As EMasterFileRecord
 
                 Dim xmasterfilerecords() As XMasterFileRecord
                 If System.IO.File.Exists(dir & "XMASTER") Then
-                    Dim xms_file As XMasterFileDescriptor
-                    xms_file = New XMasterFileDescriptor
+                    Dim xmfd As XMasterFileDescriptor
+                    xmfd = New XMasterFileDescriptor
                     Dim buff3 As Byte()
                     buff3 = ReadFile(Path & "XMASTER")
                     ' The first record-sized block is a header, so it is left out of the count.
                     ' For example, a file holding 4 blocks gives 3 records.
-                    count = CInt(buff3.Length / xms_file.MASTER_RECORD_LENGTH - 1)
+                    count = CInt(buff3.Length / xmfd.MASTER_RECORD_LENGTH - 1)
                     ReDim xmasterfilerecords(count - 1)
                     For i As Integer = 0 To count - 1
                         xmasterfilerecords(i) = New XMasterFileRecord
@@ -184,20 +184,20 @@ Option Compare Text
                     Next
                     'now all that remains is to load the other 255, UP TO A MILLION!
                 End If
-                temp_dwa = ReadFile(Path & "MASTER")
+                masterdata = ReadFile(Path & "MASTER")
                 ' The same header rule applies here. Only the EMASTER count drives the loop below.
-                count = temp_dwa.Length / .MASTER_RECORD_LENGTH - 1
+                count = masterdata.Length / .MASTER_RECORD_LENGTH - 1
                 Dim masterfilerecords(count - 1) As MasterFileRecord
                 For j As Integer = 0 To count - 1
                     masterfilerecords(j) = New MasterFileRecord
-                    masterfilerecords(j).Initialize(temp_dwa, j)
+                    masterfilerecords(j).Initialize(masterdata, j)
                 Next
-                temp_rwa = ReadFile(Path & "EMASTER")
-                count = temp_rwa.Length / ms_file.MASTER_RECORD_LENGTH - 1
-                ReDim master_records(count - 1)
+                emasterdata = ReadFile(Path & "EMASTER")
+                count = emasterdata.Length / emfd.MASTER_RECORD_LENGTH - 1
+                ReDim emasterfilerecords(count - 1)
                 For x As Integer = 0 To count - 1
-                    master_records(x) = New EMasterFileRecord
-                    master_records(x).Initialize(temp_rwa, x)
+                    emasterfilerecords(x) = New EMasterFileRecord
+                    emasterfilerecords(x).Initialize(emasterdata, x)
                 Next
                 ' MASTER and EMASTER records are paired by position. Any pair that fails to load
                 ' is skipped without notice, and F0.DAT is left out.
@@ -205,7 +205,7 @@ Option Compare Text
                     Try
                         'F0.DAT is not a security but contains info
                         If masterfilerecords(y).getFileName.ToUpper <> "F0.DAT" Then
-                            Dim temp As Metafile = New Metafile(dir & masterfilerecords(y).getFileName, masterfilerecords(y), master_records(y))
+                            Dim temp As Metafile = New Metafile(dir & masterfilerecords(y).getFileName, masterfilerecords(y), emasterfilerecords(y))
                             Stocks.Add(temp)
                         End If
                     Catch es As Exception
