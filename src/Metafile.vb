@@ -134,24 +134,24 @@ Public Class Metafile
     Public ReadOnly Property IsUpToDate() As Boolean
         Get
             Dim fridayOffset As Integer = 0
-            Dim yesterday As DateTime = Now()
+            Dim lastWeekday As DateTime = Now()
             Dim dow As System.DayOfWeek = Now.DayOfWeek
 
             ' On Monday to Friday today's date, not the previous day's, is compared with LDate. On
             ' Saturday and Sunday the date is moved back to Friday, one and two days respectively.
             If dow > DayOfWeek.Sunday AndAlso dow < DayOfWeek.Saturday Then
-                Return yesterday.Date = LDate
+                Return lastWeekday.Date = LDate
             Else
                 Select Case dow
                     Case DayOfWeek.Sunday
                         Dim twodays As TimeSpan = New TimeSpan(2, 0, 0, 0)
-                        yesterday = yesterday.Subtract(twodays)
+                        lastWeekday = lastWeekday.Subtract(twodays)
                     Case DayOfWeek.Saturday
                         Dim oneday As TimeSpan = New TimeSpan(1, 0, 0, 0)
-                        yesterday = yesterday.Subtract(oneday)
+                        lastWeekday = lastWeekday.Subtract(oneday)
                 End Select
 
-                Return yesterday.Date = LDate
+                Return lastWeekday.Date = LDate
             End If
         End Get
     End Property
@@ -459,7 +459,7 @@ Public Class Metafile
     ''' Loads the quotes from the data file into the QuoteData array of the meta file
     ''' </summary>
     Public Sub LoadQuotes()
-        Dim [of] As Integer
+        Dim offset As Integer
         Dim cf As Integer
         Dim idx As Integer = 0
         Dim RawData() As Byte = ReadFile(File)
@@ -473,9 +473,9 @@ Public Class Metafile
             Dim flds(Math.Min(RecCount - 1, 7)) As Single
             ' Starting at RecLen skips the header record. Field cf of a record sits at byte cf *
             ' 4.
-            For [of] = RecLen To RawData.Length - 1 Step RecLen
+            For offset = RecLen To RawData.Length - 1 Step RecLen
                 For cf = 0 To RecCount - 1
-                    flds(cf) = readMicrosoftBASICfloat(RawData, [of] + (cf * 4))
+                    flds(cf) = readMicrosoftBASICfloat(RawData, offset + (cf * 4))
                 Next
                 ' flds is reused for every record, so fields beyond RecCount are zeroed and a
                 ' layout index past RecCount reads 0.
