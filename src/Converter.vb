@@ -308,7 +308,7 @@ Imports System.IO
             itemVolume = quote.Attributes("Volume")
             Volume = CSng(itemVolume.Value)
 
-            xmlQuoteData(newquotecount) = New Quote(DateTime.ParseExact(strdate, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), CSng(Open), CSng(High), CSng(Low), CSng(Close), CSng(Interest), CSng(Volume))
+            xmlQuoteData(newquotecount) = New Quote(DateTime.ParseExact(strdate, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), Open, High, Low, Close, Interest, Volume)
             newquotecount += 1
         Next quote
 

@@ -68,7 +68,7 @@ Public Class Metafile
     ''' <returns>Long</returns>
     Public ReadOnly Property LastUpdateQuoteCount() As Long
         Get
-            Return CLng(LastUpdQuoteCount)
+            Return LastUpdQuoteCount
         End Get
     End Property
 
