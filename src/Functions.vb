@@ -163,7 +163,7 @@ Module Functions
         Dim b2 As Single = buffer(offset + 2) And &HFF
         Dim b3 As Single = buffer(offset + 3) And &HFF
 
-        Dim day As Long, month As Long, year As Long
+        Dim day As Long, month As Long
         ' Little-endian 32-bit value with a full year: 19950704 gives day 4, month 7, year 1995.
         ' The divisions round as in SingleToDate.
         Dim l As Long = b3 << 24 Or b2 << 16 Or b1 << 8 Or b0
@@ -171,12 +171,11 @@ Module Functions
         l = l / 100
         month = l Mod 100
         l = l / 100
-        Dim year2 = l
-        Dim year3 As Short = CShort(year2)
+        Dim year As Short = CShort(l)
         ' An impossible day or month (four zero bytes give day 0) makes New Date fail. The error
         ' is ignored and the function returns its default Date value.
         On Error Resume Next
-        readDateCVSLng = New Date(year3, CInt(month), CInt(day))
+        readDateCVSLng = New Date(year, CInt(month), CInt(day))
     End Function
     Friend Function DatetoMBF(ByRef sinput As Date) As Byte()
         Dim bytes(3) As Byte

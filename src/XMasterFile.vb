@@ -229,11 +229,8 @@ L0:
     End Function
 
     Private Function readChar(ByRef buffer() As Byte, ByRef offset As Integer) As String
-        Dim outstr As String = ""
 
-        outstr = Chr(buffer(offset))
-
-        readChar = outstr
+        readChar = Chr(buffer(offset))
 
     End Function
 #End Region
