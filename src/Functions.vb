@@ -270,9 +270,9 @@ Module Functions
         ' The full year is used here: year 1995, month 7, day 4 gives 19950704. BitConverter
         ' returns 8 bytes for a Long; callers copy only the first 4, which hold values of this
         ' size.
-        Dim DateFloat As Long = (CType(year, Long) * CType(10000.0, Long) + CType(month, Long) * CType(100.0, Long) + CType(day, Long))
+        Dim DateLng As Long = (CType(year, Long) * CType(10000.0, Long) + CType(month, Long) * CType(100.0, Long) + CType(day, Long))
 
-        bytes = BitConverter.GetBytes(DateFloat)
+        bytes = BitConverter.GetBytes(DateLng)
         Return bytes
     End Function
     Friend Function MasterByteArray(ByRef mfr As MasterFileRecord) As Byte()
