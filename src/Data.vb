@@ -145,13 +145,13 @@ Public Class Data
         Dim p As String = ProxyName
         Select Case p
             Case ""
-                ' An access type of 0 is INTERNET_OPEN_TYPE_PRECONFIG, which uses the system's
-                ' internet settings. 3 is INTERNET_OPEN_TYPE_PROXY, which uses the named proxy.
-                lReturn = InternetOpen(sAgent, 0, "", "", 0)
+                ' INTERNET_OPEN_TYPE_PRECONFIG uses the system's internet settings.
+                ' INTERNET_OPEN_TYPE_PROXY uses the named proxy.
+                lReturn = InternetOpen(sAgent, INTERNET_OPEN_TYPE_PRECONFIG, "", "", 0)
 
             Case Else
                 sProxyBypass = ""
-                lReturn = InternetOpen(sAgent, 3, p, sProxyBypass, 0)
+                lReturn = InternetOpen(sAgent, INTERNET_OPEN_TYPE_PROXY, p, sProxyBypass, 0)
         End Select
         ' Connect stays False when the session handle is zero.
         If lReturn Then
@@ -159,8 +159,8 @@ Public Class Data
             plHandle = lReturn
 
             'Make the connection
-            Chk = InternetConnect(plHandle, ServerName, 0, "", "", _
-             3, 0, 0)
+            Chk = InternetConnect(plHandle, ServerName, INTERNET_INVALID_PORT_NUMBER, "", "", _
+             INTERNET_SERVICE_HTTP, 0, 0)
             If Not Chk = 0 Then
                 'retain the session handle
                 plConnection = Chk
