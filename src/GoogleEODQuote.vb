@@ -31,8 +31,7 @@ Friend Class GoogleEODQuote
             smb0 = Split(symbols(0), "/")
             ' The date comes as month/day/year and is built from its parts, whatever the culture.
             Dim rdate0 As Date = New Date(smb0(2), smb0(0), smb0(1))
-            Dim quo As Quote = New Quote(rdate0, symbols(1), symbols(2), symbols(3), symbols(4), 0, symbols(5))
-            Return quo
+            Return New Quote(rdate0, symbols(1), symbols(2), symbols(3), symbols(4), 0, symbols(5))
         Catch ex As Exception
             ' Any failure, including a short or malformed reply, is rethrown with an "Error:"
             ' prefix and the original as the inner exception.
@@ -205,21 +204,18 @@ Friend Class GoogleEODQuote
     Private Function GetDay(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(1)
-        Return tmpdate
+        Return thedate(1)
     End Function
 
     Private Function GetMonth(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(0) - 1
-        Return tmpdate
+        Return thedate(0) - 1
     End Function
 
     Private Function GetYear(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(2)
-        Return tmpdate
+        Return thedate(2)
     End Function
 End Class
