@@ -21,8 +21,7 @@ Friend Class YahooEODQuote
             Dim dateparts(2) As String
             dateparts = Split(aData(0), "/")
             ' The date comes as month/day/year and is built from its parts, whatever the culture.
-            Dim thisQuote As New Quote(New Date(dateparts(2), dateparts(0), dateparts(1)), aData(1), aData(2), aData(3), aData(4), 0, aData(5))
-            Return (thisQuote)
+            Return New Quote(New Date(dateparts(2), dateparts(0), dateparts(1)), aData(1), aData(2), aData(3), aData(4), 0, aData(5))
         Catch ex As Exception
             ' The original error is kept as the inner exception.
             Throw New Exception("Error:" & ex.Message, ex)
@@ -167,8 +166,7 @@ Friend Class YahooEODQuote
                 aDatosDatos(7) = aDatosDatos(1)
             End If
             Debug.WriteLine("Fecha:" & aDatosDatos(2))
-            Dim thisQuote As New Quote(FixDateMod(aDatosDatos(2)), aDatosDatos(5), aDatosDatos(6), aDatosDatos(7), aDatosDatos(1), 0, aDatosDatos(8))
-            Return (thisQuote)
+            Return New Quote(FixDateMod(aDatosDatos(2)), aDatosDatos(5), aDatosDatos(6), aDatosDatos(7), aDatosDatos(1), 0, aDatosDatos(8))
         Catch ex As Net.WebException
             Debug.WriteLine(ex.Message)
             Return (Nothing)
