@@ -13,10 +13,10 @@ Friend Class GoogleEODQuote
         Try
             Const CsvExportUrl As String = "http://finance.yahoo.com/d/quotes.csv?s="
 
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl + SymbolName + "&f=d1ohgl1v"
+            Dim url As String
+            url = CsvExportUrl + SymbolName + "&f=d1ohgl1v"
 
-            Dim symbolsRequest0 As WebRequest = WebRequest.Create(symbol0)
+            Dim symbolsRequest0 As WebRequest = WebRequest.Create(url)
             Dim symbolsResponse0 As WebResponse = symbolsRequest0.GetResponse()
             Dim symbolsStream0 As StreamReader = New  _
                 StreamReader(symbolsResponse0.GetResponseStream())
@@ -46,11 +46,11 @@ Friend Class GoogleEODQuote
         Try
             'Http://finance.google.com/finance/historical?q=ORCL&enddate=Nov+23%2C+2004&startdate=Nov+15%2C+2004&output=csv
             Const CsvExportUrl0 As String = "http://finance.google.com/finance/historical?q="
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl0 & SymbolName & "&enddate=" & MonthName(EndDate.Month, True) & "+" & EndDate.Day & "+" & EndDate.Year _
+            Dim url As String
+            url = CsvExportUrl0 & SymbolName & "&enddate=" & MonthName(EndDate.Month, True) & "+" & EndDate.Day & "+" & EndDate.Year _
             & "&startdate=" & MonthName(StartDate.Month, True) & "+" & StartDate.Day & "+" & StartDate.Year & "&output=csv"
             Dim quotes As Quote()
-            Dim symbolsRequest As HttpWebRequest = CType(WebRequest.Create(symbol0), HttpWebRequest)
+            Dim symbolsRequest As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             Dim symbolsResponse As HttpWebResponse = CType(symbolsRequest.GetResponse(), HttpWebResponse)
             Dim symbolsStream As StreamReader = New StreamReader(symbolsResponse.GetResponseStream())
             Dim symbolData As String = symbolsStream.ReadToEnd()
@@ -93,10 +93,10 @@ Friend Class GoogleEODQuote
         Try
             Const CsvExportUrl As String = "http://download.finance.yahoo.com/d/quotes.csv?s="
             Const suffix As String = "&f=sl1d1t1c1ohgv&e=.csv"
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl + SymbolName + suffix
+            Dim url As String
+            url = CsvExportUrl + SymbolName + suffix
 
-            Dim symbolsRequest0 As HttpWebRequest = CType(WebRequest.Create(symbol0), HttpWebRequest)
+            Dim symbolsRequest0 As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             Dim symbolsResponse0 As HttpWebResponse = CType(symbolsRequest0.GetResponse(), HttpWebResponse)
             Dim symbolsStream0 As StreamReader = New StreamReader(symbolsResponse0.GetResponseStream())
             Dim symbolData0 As String
