@@ -9,7 +9,7 @@ Imports System.Net
 ''' </summary>
 Friend Class GoogleEODQuote
     Function TodayQuote(ByVal SymbolName As String) As Quote
-        Dim symbols() As String
+        Dim fields() As String
         Try
             Const CsvExportUrl As String = "http://finance.yahoo.com/d/quotes.csv?s="
 
@@ -26,12 +26,12 @@ Friend Class GoogleEODQuote
             symbolsResponse0.Close()
             ' Quotes, CR and LF are all removed before splitting on commas, so the reply must be a
             ' single line. A second line would merge into the last field.
-            symbols = Split(Replace(Replace(Replace(symbolData0, """", ""), vbCr, ""), vbLf, ""), ",")
-        Dim smb0(2) As String
-            smb0 = Split(symbols(0), "/")
+            fields = Split(Replace(Replace(Replace(symbolData0, """", ""), vbCr, ""), vbLf, ""), ",")
+        Dim dateparts(2) As String
+            dateparts = Split(fields(0), "/")
             ' The date comes as month/day/year and is built from its parts, whatever the culture.
-            Dim rdate0 As Date = New Date(smb0(2), smb0(0), smb0(1))
-            Return New Quote(rdate0, symbols(1), symbols(2), symbols(3), symbols(4), 0, symbols(5))
+            Dim rdate0 As Date = New Date(dateparts(2), dateparts(0), dateparts(1))
+            Return New Quote(rdate0, fields(1), fields(2), fields(3), fields(4), 0, fields(5))
         Catch ex As Exception
             ' Any failure, including a short or malformed reply, is rethrown with an "Error:"
             ' prefix and the original as the inner exception.
