@@ -40,13 +40,13 @@ Friend Class YahooEODQuote
     Public Function GetQuoteRange(ByVal SymbolName As String, ByVal StartDate As Date, ByVal EndDate As Date, Optional ByVal AdjustSplits As Boolean = True) As Quote()
         Try
 
-            Dim z As Boolean = False
+            Dim Finished As Boolean = False
             Dim PageQuotes() As Quote
             Dim Quotes() As Quote
 
             ' The loop ends when a page's second quote is already stored, when a page yields one
             ' quote or fewer, or when no page was built.
-            While Not z
+            While Not Finished
                 ' Months in this query are zero-based, so January is sent as 0.
                 Dim req As System.Net.HttpWebRequest = System.Net.WebRequest.Create("http://ichart.finance.yahoo.com/table.csv?s=" & SymbolName & "&d=" & (EndDate.Month - 1).ToString & "&e=" & EndDate.Day.ToString & "&f=" & EndDate.Year.ToString & "&g=d&a=" & (StartDate.Month - 1).ToString & "&b=" & StartDate.Day.ToString & "&c=" & StartDate.Year.ToString & "&ignore=.csv")
                 Dim resp As System.Net.HttpWebResponse = req.GetResponse()
@@ -85,15 +85,15 @@ Friend Class YahooEODQuote
                         For i As Single = 0 To Quotes.Length - 1
                             If PageQuotes.Length > 1 Then
                                 If PageQuotes(1).QDate = Quotes(i).QDate Then
-                                    z = True
+                                    Finished = True
                                 End If
                             Else
-                                z = True
+                                Finished = True
                                 Exit For
                             End If
                         Next
                     End If
-                    If z = False Then
+                    If Finished = False Then
                         If Quotes Is Nothing Then
                             ReDim Quotes(PageQuotes.Length - 1)
                             Array.Copy(PageQuotes, Quotes, PageQuotes.Length)
@@ -123,7 +123,7 @@ Friend Class YahooEODQuote
                     ' on where the previous one stopped.
                     EndDate = Quotes(Quotes.Length - 1).QDate
                 Else
-                    z = True
+                    Finished = True
                 End If
             End While
             ' This is Nothing when the first page had fewer than two data rows.
