@@ -362,7 +362,7 @@ ErrHnd:
         ' this one at the first block.
         m_blnCancel = False
         Dim strFullFile As String
-        Dim strFullFolder As String
+        Dim strFullLocalFile As String
         Dim lngBytesRecieved As Long
         Dim lngTotalDLSize As Long
         strFileName = Trim(strFileName)
@@ -384,17 +384,17 @@ ErrHnd:
         If Left(strFileName, 1) = "\" Or Left(strFileName, 1) = "/" Then strFileName = Right(strFileName, Len(strFileName) - 1)
         strFullFile = m_ServerAddress & strFileName
         ' This is the full local file path, directory plus file name.
-        strFullFolder = m_LocalDirectory & strFileName
+        strFullLocalFile = m_LocalDirectory & strFileName
         If IO.Directory.Exists(m_LocalDirectory) = False Then IO.Directory.CreateDirectory(m_LocalDirectory)
         ' Error 58 is raised when the file exists and overwriting is off. Like the checks above,
         ' it jumps to ErrHnd and returns False.
-        If m_OverwriteIfExists = False And IO.File.Exists(strFullFolder) Then
+        If m_OverwriteIfExists = False And IO.File.Exists(strFullLocalFile) Then
             Err.Raise(58, "cDownload >> DownloadFile", "File already exists")
-        ElseIf IO.File.Exists(strFullFolder) Then
+        ElseIf IO.File.Exists(strFullLocalFile) Then
             ' The old file is deleted before the request is sent. This matters because
             ' FileMode.OpenOrCreate does not truncate, so a longer leftover file would keep stale
             ' trailing bytes.
-            IO.File.Delete(strFullFolder)
+            IO.File.Delete(strFullLocalFile)
         End If
         Dim wr As Net.WebRequest
         Dim prox As Net.WebProxy
@@ -427,7 +427,7 @@ ErrHnd:
             lngTotalDLSize = -1
         End If
         Dim stream As IO.Stream = resp.GetResponseStream
-        Dim fs As New IO.FileStream(strFullFolder, IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.None)
+        Dim fs As New IO.FileStream(strFullLocalFile, IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.None)
         ' Timer counts seconds since midnight, back to 0 at midnight. i goes up by at most one per
         ' block once a second has passed, so it counts elapsed seconds only while blocks keep
         ' arriving at least once a second.
@@ -475,7 +475,7 @@ ErrHnd:
         ' The server's date is read as HTTP writes it, whatever the culture. Without a readable
         ' Last-Modified header the file keeps the time it was written.
         Dim dtModified As Date
-        If m_blnCancel = False AndAlso Date.TryParse(resp.Headers("Last-Modified"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtModified) Then IO.File.SetLastWriteTime(strFullFolder, dtModified)
+        If m_blnCancel = False AndAlso Date.TryParse(resp.Headers("Last-Modified"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dtModified) Then IO.File.SetLastWriteTime(strFullLocalFile, dtModified)
         If m_blnCancel = False Then resp.Close()
         resp = Nothing
         Return True
