@@ -9,14 +9,14 @@ Imports System.Net
 ''' </summary>
 Friend Class GoogleEODQuote
     Function TodayQuote(ByVal SymbolName As String) As Quote
-        Dim symbols() As String
+        Dim fields() As String
         Try
             Const CsvExportUrl As String = "http://finance.yahoo.com/d/quotes.csv?s="
 
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl + SymbolName + "&f=d1ohgl1v"
+            Dim url As String
+            url = CsvExportUrl + SymbolName + "&f=d1ohgl1v"
 
-            Dim symbolsRequest0 As WebRequest = WebRequest.Create(symbol0)
+            Dim symbolsRequest0 As WebRequest = WebRequest.Create(url)
             Dim symbolsResponse0 As WebResponse = symbolsRequest0.GetResponse()
             Dim symbolsStream0 As StreamReader = New  _
                 StreamReader(symbolsResponse0.GetResponseStream())
@@ -26,13 +26,12 @@ Friend Class GoogleEODQuote
             symbolsResponse0.Close()
             ' Quotes, CR and LF are all removed before splitting on commas, so the reply must be a
             ' single line. A second line would merge into the last field.
-            symbols = Split(Replace(Replace(Replace(symbolData0, """", ""), vbCr, ""), vbLf, ""), ",")
-        Dim smb0(2) As String
-            smb0 = Split(symbols(0), "/")
+            fields = Split(Replace(Replace(Replace(symbolData0, """", ""), vbCr, ""), vbLf, ""), ",")
+        Dim dateparts(2) As String
+            dateparts = Split(fields(0), "/")
             ' The date comes as month/day/year and is built from its parts, whatever the culture.
-            Dim rdate0 As Date = New Date(smb0(2), smb0(0), smb0(1))
-            Dim quo As Quote = New Quote(rdate0, symbols(1), symbols(2), symbols(3), symbols(4), 0, symbols(5))
-            Return quo
+            Dim rdate0 As Date = New Date(dateparts(2), dateparts(0), dateparts(1))
+            Return New Quote(rdate0, fields(1), fields(2), fields(3), fields(4), 0, fields(5))
         Catch ex As Exception
             ' Any failure, including a short or malformed reply, is rethrown with an "Error:"
             ' prefix and the original as the inner exception.
@@ -47,11 +46,11 @@ Friend Class GoogleEODQuote
         Try
             'Http://finance.google.com/finance/historical?q=ORCL&enddate=Nov+23%2C+2004&startdate=Nov+15%2C+2004&output=csv
             Const CsvExportUrl0 As String = "http://finance.google.com/finance/historical?q="
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl0 & SymbolName & "&enddate=" & MonthName(EndDate.Month, True) & "+" & EndDate.Day & "+" & EndDate.Year _
+            Dim url As String
+            url = CsvExportUrl0 & SymbolName & "&enddate=" & MonthName(EndDate.Month, True) & "+" & EndDate.Day & "+" & EndDate.Year _
             & "&startdate=" & MonthName(StartDate.Month, True) & "+" & StartDate.Day & "+" & StartDate.Year & "&output=csv"
             Dim quotes As Quote()
-            Dim symbolsRequest As HttpWebRequest = CType(WebRequest.Create(symbol0), HttpWebRequest)
+            Dim symbolsRequest As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             Dim symbolsResponse As HttpWebResponse = CType(symbolsRequest.GetResponse(), HttpWebResponse)
             Dim symbolsStream As StreamReader = New StreamReader(symbolsResponse.GetResponseStream())
             Dim symbolData As String = symbolsStream.ReadToEnd()
@@ -94,10 +93,10 @@ Friend Class GoogleEODQuote
         Try
             Const CsvExportUrl As String = "http://download.finance.yahoo.com/d/quotes.csv?s="
             Const suffix As String = "&f=sl1d1t1c1ohgv&e=.csv"
-            Dim symbol0 As String
-            symbol0 = CsvExportUrl + SymbolName + suffix
+            Dim url As String
+            url = CsvExportUrl + SymbolName + suffix
 
-            Dim symbolsRequest0 As HttpWebRequest = CType(WebRequest.Create(symbol0), HttpWebRequest)
+            Dim symbolsRequest0 As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             Dim symbolsResponse0 As HttpWebResponse = CType(symbolsRequest0.GetResponse(), HttpWebResponse)
             Dim symbolsStream0 As StreamReader = New StreamReader(symbolsResponse0.GetResponseStream())
             Dim symbolData0 As String
@@ -205,21 +204,18 @@ Friend Class GoogleEODQuote
     Private Function GetDay(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(1)
-        Return tmpdate
+        Return thedate(1)
     End Function
 
     Private Function GetMonth(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(0) - 1
-        Return tmpdate
+        Return thedate(0) - 1
     End Function
 
     Private Function GetYear(ByVal datetosplit As Date) As String
         Dim thedate() As String
         thedate = Split(CStr(datetosplit), "/")
-        Dim tmpdate As String = thedate(2)
-        Return tmpdate
+        Return thedate(2)
     End Function
 End Class
