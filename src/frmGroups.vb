@@ -47,8 +47,8 @@ Public Class frmGroups
     Private Sub frmGroups_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CheckedListBox1.Items.Clear()
 
-        Dim folder As New System.Text.StringBuilder(255)
-        GetSystemDirectory(folder, 255)
+        Dim folder As New System.Text.StringBuilder(MAX_PATH)
+        GetSystemDirectory(folder, MAX_PATH)
         Dim ZTemp As String
 
         'Download Security Groups
@@ -131,8 +131,8 @@ Public Class frmGroups
         Dim key As String = "147852"
         Dim tde As New Simple3Des(key)
 
-        Dim folder As New System.Text.StringBuilder(255)
-        GetSystemDirectory(folder, 255)
+        Dim folder As New System.Text.StringBuilder(MAX_PATH)
+        GetSystemDirectory(folder, MAX_PATH)
 
 
         Dim MsdaPath As String = GetLastSecurityPath()
@@ -235,8 +235,8 @@ Err_SearchSymbolInDirectories:
         Dim sym As String = ""
         Dim Fileame As String = ""
 
-        Dim folder As New System.Text.StringBuilder(255)
-        GetSystemDirectory(folder, 255)
+        Dim folder As New System.Text.StringBuilder(MAX_PATH)
+        GetSystemDirectory(folder, MAX_PATH)
 
         Dim GTempFilePath As String
         GTempFilePath = folder.ToString & "\" & "mcg"
