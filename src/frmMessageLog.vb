@@ -20,12 +20,12 @@ Public Class frmMessageLog
         Dim n As Integer
         Dim MessageDate As Date
 
-        Dim sysInfo As New System.Text.StringBuilder(255)
+        Dim sysInfo As New System.Text.StringBuilder(MAX_PATH)
         Dim SystemDir As String
 
         ' The database is winmd.dat in the Windows system directory. The buffer holds up to 255
         ' characters.
-        GetSystemDirectory(sysInfo, 255)
+        GetSystemDirectory(sysInfo, MAX_PATH)
 
         SystemDir = sysInfo.ToString
         connWinmdDat = New ADODB.Connection
@@ -122,10 +122,10 @@ Public Class frmMessageLog
         Dim strConn As String
         Dim WinmdDat As String
 
-        Dim sysInfo As New System.Text.StringBuilder(255)
+        Dim sysInfo As New System.Text.StringBuilder(MAX_PATH)
         Dim SystemDir As String
 
-        GetSystemDirectory(sysInfo, 255)
+        GetSystemDirectory(sysInfo, MAX_PATH)
 
         SystemDir = sysInfo.ToString
         connWinmdDat = New ADODB.Connection
@@ -274,9 +274,9 @@ Public Class frmMessageLog
         DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells("IsRead").Value = True
         cmdDelete.Visible = True
 
-        Dim sysInfo As New System.Text.StringBuilder(255)
+        Dim sysInfo As New System.Text.StringBuilder(MAX_PATH)
         Dim SystemDir As String
-        GetSystemDirectory(sysInfo, 255)
+        GetSystemDirectory(sysInfo, MAX_PATH)
         SystemDir = sysInfo.ToString
         Dim connWinmdDat As New ADODB.Connection
         Dim WinmdDat As String = SystemDir & "\winmd.dat"
