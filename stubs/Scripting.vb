@@ -1,6 +1,6 @@
 ' Stand-in for the COM library Scripting (Microsoft Scripting Runtime): the Dictionary that Data.vb
 ' fills with form fields. Keys and items come back in the order they were added.
-Namespace Scripting
+Namespace Global.Scripting
 
     Public Interface Dictionary
         Sub Add(ByVal Key As Object, ByVal Item As Object)
