@@ -186,7 +186,7 @@ Module Functions
         ' Dates are stored as (year - 1900) * 10000 + month * 100 + day; year offset 95, month 7,
         ' day 4 gives 950704. Single holds integers exactly up to 2^24, so numbers this size keep
         ' every digit.
-        Dim DateFloat As Single = (CType(year, Single) * CType(10000.0, Single) + CType(month, Single) * CType(100.0, Single) + CType(day, Single))
+        Dim DateFloat As Single = year * 10000.0F + month * 100.0F + day
 
         ' The float bits are then moved into the MBF layout exactly as in floattoMBF.
         Dim DateInt As Int32 = BitConverter.ToInt32(BitConverter.GetBytes(DateFloat), 0)
@@ -211,7 +211,7 @@ Module Functions
 
         ' Same number as DatetoMBF, but left as IEEE single bytes in BitConverter's machine byte
         ' order.
-        Dim DateFloat As Single = (CType(year, Single) * CType(10000.0, Single) + CType(month, Single) * CType(100.0, Single) + CType(day, Single))
+        Dim DateFloat As Single = year * 10000.0F + month * 100.0F + day
 
         bytes = BitConverter.GetBytes(DateFloat)
         Return bytes
@@ -270,7 +270,7 @@ Module Functions
         ' The full year is used here: year 1995, month 7, day 4 gives 19950704. BitConverter
         ' returns 8 bytes for a Long; callers copy only the first 4, which hold values of this
         ' size.
-        Dim DateLng As Long = (CType(year, Long) * CType(10000.0, Long) + CType(month, Long) * CType(100.0, Long) + CType(day, Long))
+        Dim DateLng As Long = year * 10000 + month * 100 + day
 
         bytes = BitConverter.GetBytes(DateLng)
         Return bytes
