@@ -12,8 +12,13 @@ export MONO_IOMAP=all LANG=en_GB.UTF-8
 export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$(mktemp -d)}"
 RUNNER="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 set +e
-xvfb-run -a mono "$RUNNER" bin/Debug/net48/METADATA.Tests.dll -parallel none | tee /tmp/metadata-tests.log
-STATUS=${PIPESTATUS[0]}
+# Mono can hang now and then while the runner unloads the tests' AppDomain; such a run is ended and
+# run once more.
+for TRY in 1 2; do
+  timeout -k 30 1200 xvfb-run -a mono "$RUNNER" bin/Debug/net48/METADATA.Tests.dll -parallel none | tee /tmp/metadata-tests.log
+  STATUS=${PIPESTATUS[0]}
+  [ "$STATUS" = 124 ] || break
+done
 set -e
 # The closing line that CI reads: N passed, N failed.
 grep -o "Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*" /tmp/metadata-tests.log | tail -1 |
